@@ -69,14 +69,14 @@ Friend Class EndUser_Window
 		
 		' START Setup DigitizeList
 		
-		If gMAX_NUM_DIGI_CH_IN_SYSTEM_iNet32dll < 10 Then
+		If gMaxNumOfDigiChannels < 10 Then
 			' The channel list below is sized from this value, so it must be set by the init
 			' routine first.
-			Call EndProgram_iNet("gMAX_NUM_DIGI_CH_IN_SYSTEM_iNet32dll had not been sent in vb init routine.")
+			Call EndProgram_iNet("gMaxNumOfDigiChannels had not been sent in vb init routine.")
 		End If
-		ReDim ptrChAddr_err2(gMAX_NUM_DIGI_CH_IN_SYSTEM_iNet32dll)
+		ReDim ptrChAddr_err2(gMaxNumOfDigiChannels)
 		
-		Call Get_List_of_Voltage_Input_Channels__VB(ptrChAddr_err2, gZeroStart_ChAddr, 0, gMAX_NUM_DIGI_CH_IN_SYSTEM_iNet32dll, -1, 0, -1, 0, 0, 0, numChannels_err2)
+		Call Get_List_of_Voltage_Input_Channels__VB(ptrChAddr_err2, gZeroStart_ChAddr, 0, gMaxNumOfDigiChannels, -1, 0, -1, 0, 0, 0, numChannels_err2)
 		
 		If numChannels_err2 < 2 Then
 			Call EndProgram_iNet("we could not locate at least TWO high speed Vin+ channels")

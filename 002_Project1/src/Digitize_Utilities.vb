@@ -82,6 +82,25 @@ Module Digitize_Utilities
     ''' </summary>
     Public Const jFFTMassage As Short = 2
 
+    ''' <summary>
+    ''' The last three arguments of Set_iNet_TIMING_Parameters (saveDataOption, showAlertOnOverflow,
+    ''' switchAccurately): the driver keeps the data in its RAM buffers and saves nothing to disk,
+    ''' since the programs save it themselves.
+    ''' </summary>
+    Public Const Digitize_Strategy As Short = ion_gSaveDataPopup_ToRamBuffer
+    Public Const DISABLE_ALL_OTHER_DIGITIZING_CHANNELS As Short = ion_gOnOffPopup_On
+    Public Const DISABLE_IN_PROTECTED_PARAMETER_AREA As Short = ion_gOnOffPopup_On
+
+    ''' <summary>
+    ''' Shown by DigitizeProcess_Start when the digitize list is empty; a program may set its own.
+    ''' </summary>
+    Public gMessageThatWeShowWhenUserTrysToDigitizeWithNoChannelsEnabledForDigitizing As String = "No channels have been selected to digitize."
+
+    ''' <summary>
+    ''' The channel address the channel searches start from: zero, the beginning of the network.
+    ''' </summary>
+    Public gZeroStart_ChAddr As chAddrP
+
     '======================================================================
     'The Timer object is no longer a form component as in VB6. It has to be created in code from the .NET library,
     'and the interrupt routine is a subroutine, not a function.
@@ -442,6 +461,13 @@ doneServicing:
         DigitizeList_AddOneItem = returnVar
     End Function
 
+    'The chAddrP form of DigitizeList_AddOneItem.
+    Public Function DigitizeList_AddOneItem_ChAddrP(ByRef chAddrDLL As chAddrP, ByVal massageType_arg As Short, ByVal runEndUser_SegmentProcessor As Short) As Short
+        Dim netNum, devNum, modNum, chanNum As Short
+        GetChannelAddress(chAddrDLL, netNum, devNum, modNum, chanNum)
+        DigitizeList_AddOneItem_ChAddrP = DigitizeList_AddOneItem(netNum, devNum, modNum, chanNum, massageType_arg, runEndUser_SegmentProcessor)
+    End Function
+
     Public Sub DigitizeList_ResetDataArray(cNum As Integer)
         Dim ptIndex_base0 As Integer
 
@@ -651,6 +677,77 @@ cleanExit:
     End Sub
 
     '=========================================================================
+    'Starts a digitization that the timer services: attach the arrays, set the timing, press
+    'button 1, then DigitizeProcess_Tick calls DigitizeProcess_ServiceIncomingData on every tick.
+    Public Function DigitizeProcess_Start() As Short
+        Dim returnVar As Short
+        Dim cNum As Short
+
+        If gCurrentlyDigitizing Then Exit Function
+        If gNumDigiCh = 0 Then
+            MsgBox(gMessageThatWeShowWhenUserTrysToDigitizeWithNoChannelsEnabledForDigitizing)
+            Exit Function
+        End If
+
+        gPtsPerScan_currentData = gPtsPerScan_nextDigi
+        gSampleRate_currentData = gSampleRate_nextDigi
+        For cNum = 0 To gNumDigiCh - 1
+            DigitizeList_ResetDataArray(cNum)
+        Next cNum
+
+        returnVar = VbDataBuffers_AttachToDLLUserBuffers(gNumDigiCh, gDigiChan, gPtsPerScan_nextDigi)
+        If ErrorHere(returnVar, "DigitizeProcess_Start()") Then GoTo cleanExit
+        returnVar = Set_iNet_TIMING_Parameters(CSng(gSampleRate_nextDigi), gPtsPerScan_nextDigi, gNumScans, gContinuousScans, Digitize_Strategy, DISABLE_ALL_OTHER_DIGITIZING_CHANNELS, DISABLE_IN_PROTECTED_PARAMETER_AREA)
+        If ErrorHere(returnVar, "Set_iNet_TIMING_Parameters()") Then GoTo cleanExit
+        returnVar = PRESS_iNet_BUTTON(1)
+        If ErrorHere(returnVar, "StartDigitizeCommand") Then GoTo cleanExit
+
+        gTheNextDataAccessIsTheLast_ofEntireDigitization = FALSE
+        gTheNextDataAccessWillPullToTheEndOfAScan = FALSE
+        gControllerIsFinishedWithDigitization = FALSE
+        gLast_scanNum_base1_pulled_inFull = 0
+        gLast_scanNum_base1_pushed_inFull = 0
+        gDigitizeProcessCtr = 0
+        gInsideTimerServiceRoutine = False
+
+        'displayed channels start on a cleared display
+        For cNum = 0 To gNumDigiCh - 1
+            If gDigiChan(cNum).bNum >= 0 And gDigiChan(cNum).dNum >= 0 Then
+                gBox(gDigiChan(cNum).bNum).disp(gDigiChan(cNum).dNum).clrBeforePlot = -1
+            End If
+        Next cNum
+
+        gCurrentlyDigitizing = True
+        If ValidObject(gStartStopButton) Then
+            gStartStopButton.Text = "Stop"
+        End If
+
+        gDigitizeProcessTimer = New System.Windows.Forms.Timer()
+        gDigitizeProcessTimer.Interval = 100
+        AddHandler gDigitizeProcessTimer.Tick, AddressOf gEndUser_CLASS.DigitizeProcess_Tick
+        gDigitizeProcessTimer.Start()
+        Exit Function
+
+cleanExit:
+        VbDataBuffers_DetachFromDLLUserBuffers(gNumDigiCh, gDigiChan)
+        DigitizeProcess_Start = returnVar
+    End Function
+
+    '================================================================
+    'Transforms points 0 to 2^power - 1 of dataArray in place into 2^(power-1) magnitudes, from 0 Hz
+    'to half the sample rate. numFreqPts returns their number, or -1 on error.
+    Public Sub FFT_DataArray(ByRef dataArray As DataArrayType, ByVal power As Integer, ByRef numFreqPts As Integer, ByVal sampleRate As Double)
+        If power < 1 Or dataArray.data.Length < 2 ^ power Then
+            numFreqPts = -1
+            Exit Sub
+        End If
+        numFreqPts = 2 ^ (power - 1)
+        fft_VB(dataArray.data, power)
+        ComplexToMagnitudes_VB(dataArray.data, numFreqPts)
+        dataArray.numValidPts = numFreqPts
+        dataArray.ptsPerXunit = numFreqPts / (sampleRate / 2)
+        dataArray.firstPt_Xunits = 0
+    End Sub
 
     'NOTE: this stop function can be called when the channels are NOT digitizing or when they are digitizing.
     Public Function DigitizeProcess_Stop() As Short
@@ -935,6 +1032,37 @@ cleanExit:
 cleanExit:
         DigitizeList_CopyFromDriverDLL = fnVal
     End Function
+
+    '================================================================
+    'Lists the voltage-input channels (those the driver names "Vin...") in network order from
+    'startAddr, at most maxNum, into chAddrList(); numFound returns how many. netNum and deviceNum
+    'of -1 take any network and device; the options are off at 0 and none is defined yet.
+    Public Sub Get_List_of_Voltage_Input_Channels__VB(ByRef chAddrList() As chAddrP, ByRef startAddr As chAddrP, ByVal startOption As Short, ByVal maxNum As Short, ByVal netNum As Short, ByVal netOption As Short, ByVal deviceNum As Short, ByVal deviceOption As Short, ByVal moduleOption As Short, ByVal channelOption As Short, ByRef numFound As Short)
+        Dim net, dev, modu, chan As Short
+        Dim startNet, startDev, startMod, startChan As Short
+        Dim channelName As String = ""
+
+        numFound = 0
+        GetChannelAddress(startAddr, startNet, startDev, startMod, startChan)
+        For net = 1 To GET_NUMBER_OF_NETWORKS()
+            If netNum <> -1 And net <> netNum Then Continue For
+            For dev = 1 To GET_NUMBER_OF_DEVICES(net)
+                If deviceNum <> -1 And dev <> deviceNum Then Continue For
+                For modu = 1 To GET_NUMBER_OF_MODULES(net, dev)
+                    For chan = 1 To GET_NUMBER_OF_CHANNELS(net, dev, modu)
+                        If numFound >= maxNum Then Exit Sub
+                        ' channels before the start address are skipped
+                        If ((net * 256 + dev) * 256 + modu) * 256 + chan < ((startNet * 256 + startDev) * 256 + startMod) * 256 + startChan Then Continue For
+                        iNet_VB_cString(net, dev, modu, chan, -6, 3, 1, channelName)
+                        If channelName.StartsWith("Vin") Then
+                            LoadChannelAddress(chAddrList(numFound), net, dev, modu, chan)
+                            numFound += 1
+                        End If
+                    Next chan
+                Next modu
+            Next dev
+        Next net
+    End Sub
 
     Public Function DigitizeProcess_MeasureActualSampleRate() As Single
         'Here we turn on all the digitize channels and set up the digitization

@@ -66,7 +66,7 @@ Friend Class EndUser_Window
         METHOD_Channels_Button_Click()
     End Sub
     Private Sub Help_button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Help_button.Click
-        TextWindow.DefInstance.OpenTextWindow("c:\Program files\instruNet\Programming Interfaces\Visual Basic .Net\Working with Visual BASIC .Net.txt", "VB Help", 0)
+        iNet_OpenTextWindow_instrunet_vb_help()
     End Sub
     Private Sub StartStopButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles StartStopButton.Click
         METHOD_StartStopButton_Click()
@@ -131,6 +131,14 @@ Friend Class EndUser_Window
         Call METHOD_hPos_scroll_Change(Index)
 
     End Sub
+    Private Sub hPos_scroll_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs)
+        Dim KeyCode As Short = eventArgs.KeyCode
+        ' Shift, Control and Alt sit at &H10000, &H20000 and &H40000, so this gives the 1, 2 and 4
+        ' modifier mask.
+        Dim Shift As Short = eventArgs.KeyData \ &H10000
+        Dim Index As Short = hPos_scroll.GetIndex(eventSender)
+        Call METHOD_hPos_scroll_KeyDown(Index, KeyCode, Shift)
+    End Sub
     Private Sub hPos_scroll_Scroll(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ScrollEventArgs) Handles hPos_scroll.Scroll
         ' Only EndScroll is acted on, so dragging the thumb updates the view once, when it is
         ' released.
@@ -168,6 +176,12 @@ Friend Class EndUser_Window
 
         Call METHOD_vPos_scroll_Change(Index)
 
+    End Sub
+    Private Sub vPos_scroll_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs)
+        Dim KeyCode As Short = eventArgs.KeyCode
+        Dim Shift As Short = eventArgs.KeyData \ &H10000
+        Dim Index As Short = vPos_scroll.GetIndex(eventSender)
+        Call METHOD_vPos_scroll_KeyDown(Index, KeyCode, Shift)
     End Sub
     Private Sub vPos_scroll_Scroll(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ScrollEventArgs) Handles vPos_scroll.Scroll
         Dim Index As Short = vPos_scroll.GetIndex(eventSender)

@@ -957,6 +957,7 @@ CatchFileOpenSaveErrors_here:
     ''' </summary>
     Function ErrorHere(ByVal errorCode As Short, ByVal message As String) As Short
         If errorCode Then
+            ErrorHere = errorCode
             AlertOnError(errorCode)
             If Len(message) Then
                 message = "We hit an error at " & message
@@ -964,6 +965,13 @@ CatchFileOpenSaveErrors_here:
             End If
         End If
     End Function
+
+    ''' <summary>
+    ''' Opens the help text, which ships beside the program, in the text window.
+    ''' </summary>
+    Public Sub iNet_OpenTextWindow_instrunet_vb_help()
+        TextWindow.DefInstance.OpenTextWindow(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Working with Visual BASIC .Net.txt"), "VB Help", 0)
+    End Sub
 
     ' This Subroutine is called once per application to Load the iNet32.DLL
     Sub Initialize_instruNet_interface()

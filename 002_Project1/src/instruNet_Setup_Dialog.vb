@@ -21,7 +21,12 @@ Friend Class instruNet_Setup_Dialog
 	End Property
 #End Region
     Private Sub instruNet_Setup_Dialog_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-
+        ' The fields show the current settings, the reverse of what OK reads back.
+        SampleRate_field.Text = CStr(Digitize_Utilities.gSampleRate_nextDigi)
+        ptsPerScan_field.Text = CStr(Digitize_Utilities.gPtsPerScan_nextDigi)
+        NumOfScans_Field.Text = CStr(Digitize_Utilities.gNumScans)
+        ContScans_Popup.SelectedIndex = IIf(Digitize_Utilities.gContinuousScans <> 0, 0, 1)
+        ProcessSegOrScan.SelectedIndex = IIf(Digitize_Utilities.gProcessSegmentsInsteadOfScans, 1, 0)
     End Sub
 
     Private Sub Cancel_button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Cancel_button.Click
