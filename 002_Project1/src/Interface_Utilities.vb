@@ -471,16 +471,17 @@ ionWiringFunction_Error:
         '                        gRun_EndUser_SegmentProcessor }
         '=======================================================================
         If (isSave And doTimingInfo) Then
-            ' Store digitization technique information
+            ' Store digitization technique information; the flags as numbers (True is -1), since
+            ' the loader reads every value of this section as a number.
             WriteLine(resp_L, "TimingParams_Start", 0)
             WriteLine(resp_L, "gNumScans", gNumScans)
             WriteLine(resp_L, "gPtsPerScan_nextDigi", gPtsPerScan_nextDigi)
             WriteLine(resp_L, "gSampleRate_nextDigi", gSampleRate_nextDigi)
             WriteLine(resp_L, "gContinuousScans", gContinuousScans)
-            WriteLine(resp_L, "gProcessSegmentsInsteadOfScans", gProcessSegmentsInsteadOfScans)
-            WriteLine(resp_L, "gRun_EndUser_PostAcqAnalysis", gRun_EndUser_PostAcqAnalysis)
-            WriteLine(resp_L, "gRun_EndUser_SegmentProcessor", gRun_EndUser_SegmentProcessor)
-            WriteLine(resp_L, "gCopyChannelsFromNetworkPage", gCopyChannelsFromNetworkPage)
+            WriteLine(resp_L, "gProcessSegmentsInsteadOfScans", CShort(gProcessSegmentsInsteadOfScans))
+            WriteLine(resp_L, "gRun_EndUser_PostAcqAnalysis", CShort(gRun_EndUser_PostAcqAnalysis))
+            WriteLine(resp_L, "gRun_EndUser_SegmentProcessor", CShort(gRun_EndUser_SegmentProcessor))
+            WriteLine(resp_L, "gCopyChannelsFromNetworkPage", CShort(gCopyChannelsFromNetworkPage))
             WriteLine(resp_L, "TimingParams_End", 0)
 
         Else

@@ -1,0 +1,203 @@
+''' <summary>Program 002, and through it the shared modules, the setup dialog and the driver stand-in.</summary>
+Public Class Program002Tests
+
+    ' Channels 1 and 2 of the demo device, chosen on the network page.
+    Private Shared Sub ChooseTwoChannels(ByVal w As EndUser_Window)
+        Environment.SetEnvironmentVariable("INET32_CHANNELS", "1,2")
+        w.Channels_Button.PerformClick()
+    End Sub
+
+    ' A short acquisition: 200 points at 1000 Hz, one scan.
+    Private Shared Sub ShortTiming()
+        DigitizeProcess_SetTimingParams(200, 1, 1000, False, True, True, False, True, False)
+    End Sub
+
+    <Fact>
+    Public Sub Start_ShowsOneTimeWaveformsBox()
+        Run(Sub()
+                Window()
+                Assert.Equal(1, gNumBoxes)
+                Assert.Equal("Time Waveforms", gBox(0).hDispBoxTitle_text)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Channels_CopiesTheNetworkPageChannelsIntoTheBox()
+        Run(Sub()
+                ChooseTwoChannels(Window())
+                Assert.Equal(2, gNumDigiCh)
+                Assert.Equal(2, gBox(0).numDisp)
+                Assert.Equal("Vin+1", gBox(0).disp(0).name)
+                Assert.Equal("Vin+2", gBox(0).disp(1).name)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Acquire_FillsEachChannelsArrayWithTheScan()
+        Run(Sub()
+                Dim w = Window()
+                ChooseTwoChannels(w)
+                ShortTiming()
+                Acquire(w)
+                Assert.Equal("Start", w.StartStopButton.Text)
+                Assert.Equal(0, CONTROLLER_IS_DIGITIZING(1))
+                For c = 0 To 1
+                    Assert.Equal(200, gDigiChan(c).dataArrayY.numValidPts)
+                    Assert.Contains(gDigiChan(c).dataArrayY.data.Take(200), Function(v) v <> 0)
+                Next
+                Assert.NotEqual(gDigiChan(0).dataArrayY.data(10), gDigiChan(1).dataArrayY.data(10))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Acquire_StopEndsAContinuousAcquisition()
+        Run(Sub()
+                Dim w = Window()
+                ChooseTwoChannels(w)
+                DigitizeProcess_SetTimingParams(200, 1, 1000, True, True, True, False, True, False)
+                w.StartStopButton.PerformClick()
+                Assert.Equal("Stop", w.StartStopButton.Text)
+                Pump(Function() False, 0.5)
+                Assert.True(gCurrentlyDigitizing)
+                w.StartStopButton.PerformClick()
+                Assert.False(gCurrentlyDigitizing)
+                Assert.Equal("Start", w.StartStopButton.Text)
+                Assert.Equal(0, CONTROLLER_IS_DIGITIZING(1))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Acquire_WithNoChannelsShowsTheMessageAndStartsNothing()
+        Run(Sub()
+                Dim w = Window()
+                Environment.SetEnvironmentVariable("INET32_CHANNELS", "0")
+                w.Channels_Button.PerformClick()
+                Assert.Equal(0, gNumDigiCh)
+                Dim messages = WithModals(Sub() w.StartStopButton.PerformClick())
+                Assert.Equal({"No channels have been selected to digitize."}, messages)
+                Assert.False(gCurrentlyDigitizing)
+                Assert.Null(gDigitizeProcessTimer)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Setup_ShowsTheCurrentValuesAndOkKeepsTheUnchangedOnes()
+        Run(Sub()
+                Dim w = Window()
+                ChooseTwoChannels(w)
+                ShortTiming()
+                Dim shown As String() = Nothing
+                WithModals(Sub() w.Setup_Button.PerformClick(),
+                           Sub(dialog)
+                               Dim d = CType(dialog, instruNet_Setup_Dialog)
+                               shown = {d.SampleRate_field.Text, d.ptsPerScan_field.Text, d.NumOfScans_Field.Text}
+                               d.ptsPerScan_field.Text = "300"
+                               d.OK_button.PerformClick()
+                           End Sub)
+                Assert.Equal({"1000", "200", "1"}, shown)
+                Assert.Equal(1000, gSampleRate_nextDigi)
+                Assert.Equal(1, gNumScans)
+                Acquire(w)
+                Assert.Equal(300, gDigiChan(0).dataArrayY.numValidPts)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Setup_ARefusedSampleRateTakesTheErrorPath()
+        Run(Sub()
+                Dim w = Window()
+                ShortTiming()
+                Dim messages = WithModals(Sub() w.Setup_Button.PerformClick(),
+                                          Sub(dialog)
+                                              Dim d = CType(dialog, instruNet_Setup_Dialog)
+                                              d.SampleRate_field.Text = "0"
+                                              d.OK_button.PerformClick()
+                                          End Sub)
+                Assert.Contains("We hit an error at dpmasr2", messages)
+                Assert.Contains("Digitize_iNet_Data() Error. Simulation is being turned on", messages)
+                Assert.Equal(1, gSampleRate_nextDigi)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Help_OpensTheHelpTextWindow()
+        Run(Sub()
+                Window().Help_button.PerformClick()
+                Dim help = Application.OpenForms.OfType(Of TextWindow).Single()
+                Assert.Equal("VB Help", help.Text)
+                Assert.Equal(IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Working with Visual BASIC .Net.txt")), help.Text_field.Text)
+                help.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Scroll_ButtonsChangeBox0sScalesAndKey0Recentres()
+        Run(Sub()
+                Dim w = Window()
+                ChooseTwoChannels(w)
+                Dim width = gBox(0).disp(0).dispWidth_xEU
+                w.hPos_increment(0).PerformClick()
+                Assert.NotEqual(width, gBox(0).disp(0).dispWidth_xEU)
+                Dim height = gBox(0).disp(0).dispHeight_yEu
+                w.vPos_increment(0).PerformClick()
+                Assert.NotEqual(height, gBox(0).disp(0).dispHeight_yEu)
+
+                Dim bar = w.vPos_scroll(0)
+                Dim centre = bar.Value
+                Dim middle = gBox(0).disp(0).dispMid_yEu
+                bar.Value = Math.Min(bar.Maximum, centre + 10)
+                Raise(bar, "OnScroll", New ScrollEventArgs(ScrollEventType.EndScroll, bar.Value))
+                Assert.NotEqual(middle, gBox(0).disp(0).dispMid_yEu)
+                Raise(bar, "OnKeyDown", New KeyEventArgs(Keys.D0))
+                Assert.Equal(centre, bar.Value)
+                Assert.Equal(middle, gBox(0).disp(0).dispMid_yEu, 6)
+            End Sub)
+    End Sub
+End Class
+
+Public Class SaveLoad002Tests
+
+    <Fact>
+    Public Sub SaveThenLoad_BringsBackTimingChannelsDataAndDisplays()
+        Run(Sub()
+                Dim w = Window()
+                Environment.SetEnvironmentVariable("INET32_CHANNELS", "1,2")
+                w.Channels_Button.PerformClick()
+                DigitizeProcess_SetTimingParams(200, 1, 1000, False, True, True, False, True, False)
+                Acquire(w)
+                Dim saved = gDigiChan(1).dataArrayY.data.Take(200).ToArray()
+                Dim top = gBox(0).disp(1).dispTop_yEu
+                Assert.Empty(WithModals(Sub() w.Save_button.PerformClick()))
+
+                Environment.SetEnvironmentVariable("INET32_CHANNELS", "3")
+                w.Channels_Button.PerformClick()
+                DigitizeProcess_SetTimingParams(500, 3, 2000, True, False, False, True, False, False)
+                gBox(0).disp(0).dispTop_yEu = 99
+                Assert.Empty(WithModals(Sub() w.load_button.PerformClick()))
+
+                Assert.Equal(200, gPtsPerScan_nextDigi)
+                Assert.Equal(1, gNumScans)
+                Assert.Equal(1000, gSampleRate_nextDigi)
+                Assert.Equal(0, gContinuousScans)
+                Assert.True(gProcessSegmentsInsteadOfScans)
+                Assert.True(gCopyChannelsFromNetworkPage)
+                Assert.Equal(2, gNumDigiCh)
+                Assert.Equal({1, 2}, {gDigiChan(0).chanNum, gDigiChan(1).chanNum})
+                Assert.Equal(saved, gDigiChan(1).dataArrayY.data.Take(200).ToArray())
+                Assert.Equal(top, gBox(0).disp(1).dispTop_yEu)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Load_CountsAndReportsAnUnrecognizedLine()
+        Run(Sub()
+                Dim w = Window()
+                Environment.SetEnvironmentVariable("INET32_CHANNELS", "1")
+                w.Channels_Button.PerformClick()
+                Assert.Empty(WithModals(Sub() w.Save_button.PerformClick()))
+                Dim file = IO.Path.Combine(DataDir, "Internal.iNt")
+                IO.File.WriteAllText(file, IO.File.ReadAllText(file).Replace("""TimingParams_End""", """gNoSuchSetting"",5" & vbCrLf & """TimingParams_End"""))
+                Assert.Equal({"We hit  1 lines of unrecognized data."}, WithModals(Sub() w.load_button.PerformClick()))
+            End Sub)
+    End Sub
+End Class
