@@ -69,4 +69,19 @@ Public Class Program001Tests
                 Assert.Equal(saved, CType(maxField.GetValue(w), Double()).Take(2).ToArray())
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub Resize_RecalculatesTheBoxesToFitTheirPictureBoxes()
+        Run(Sub()
+                Dim w = Window()
+                Dim left = gBox(2).dispBoxLeft_xCoord
+                w.Box(2).Left += 40
+                Assert.Equal(left, gBox(2).dispBoxLeft_xCoord)
+                w.Width += 100
+                Assert.True(Pump(Function() gBox(2).dispBoxLeft_xCoord = left + 40, 2))
+                w.Box(2).Left -= 40
+                w.Width -= 100
+                Assert.True(Pump(Function() gBox(2).dispBoxLeft_xCoord = left, 2))
+            End Sub)
+    End Sub
 End Class

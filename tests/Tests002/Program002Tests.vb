@@ -201,3 +201,27 @@ Public Class SaveLoad002Tests
             End Sub)
     End Sub
 End Class
+
+Public Class Display002Tests
+
+    <Fact>
+    Public Sub Markers_AClickMovesBox0sMarkerToTheClickedX()
+        Run(Sub()
+                Dim w = Window()
+                Environment.SetEnvironmentVariable("INET32_CHANNELS", "1,2")
+                w.Channels_Button.PerformClick()
+                Dim y = (gBox(0).hUpperLabel_Bot_yCoord + gBox(0).hLowerLabel_Top_yCoord) \ 2
+                For Each x In {gBox(0).dispBoxLeft_xCoord + 40, gBox(0).dispBoxLeft_xCoord + 150}
+                    Raise(w, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+                    Assert.Equal(Translate_xCoord_to_xEU(0, gBox(0).markerPos_dNum(0), x), gBox(0).markerPos_xEU(0))
+                Next
+                Assert.NotEqual(gBox(0).prevMarkerPos_xEU(0), gBox(0).markerPos_xEU(0))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Labels_NumbersReadAsVB6FormatsThem()
+        Assert.Equal({"0", "1.23E-04", ".005", ".7143", "3.333", "12.5", "-123.5", "12345.7", "1.23E+06"},
+                     {0, 0.0001234, 0.005, 0.71428, 3.33333, 12.5, -123.45, 12345.67, 1234567}.Select(Function(n) NumToStr(n)))
+    End Sub
+End Class
