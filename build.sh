@@ -11,7 +11,7 @@ I386_LIBS="libc6:i386 libgcc-s1:i386 libx11-6:i386 libgssapi-krb5-2:i386 libcups
  libexif12:i386 libfontconfig1:i386 libgif7:i386 libglib2.0-0:i386 libharfbuzz0b:i386 libjpeg62-turbo:i386
  libpango-1.0-0:i386 libpangocairo-1.0-0:i386 libpng16-16:i386 libtiff6:i386"
 PKGS="mono-runtime mono-devel libmono-system-windows-forms4.0-cil libmono-system-xml-linq4.0-cil xvfb
- gcc-multilib cups printer-driver-cups-pdf xauth $I386_LIBS"
+ gcc-multilib cups printer-driver-cups-pdf xauth xdotool $I386_LIBS"
 
 missing=""
 for p in $PKGS; do dpkg -s "$p" >/dev/null 2>&1 || missing="$missing $p"; done
@@ -35,5 +35,5 @@ sed -i "s|</configuration>|<dllmap dll=\"iNet32.DLL\" target=\"$OUT/libiNet32.so
 
 # The three programs (with the stand-ins in stubs/) and the tests.
 for p in 001 002 003; do
-  dotnet build -nologo -v q -c Release "$ROOT/${p}_Project1/src/Project1.vbproj" -o "$OUT/$p"
+  dotnet build -nologo -v q -clp:ErrorsOnly -c Release "$ROOT/${p}_Project1/src/Project1.vbproj" -o "$OUT/$p"
 done

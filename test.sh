@@ -3,13 +3,14 @@
 set -euo pipefail
 ROOT=$(cd "$(dirname "$0")" && pwd)
 bash "$ROOT/build.sh"
+bash "$ROOT/printer.sh"   # the print tests print to the PDF printer
 OUT="$ROOT/out"
 RT="$OUT/mono32"
 XUNIT="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net452"
 export MONO_IOMAP=all LD_LIBRARY_PATH="$RT/usr/lib"
 status=0
 for p in 001 002 003; do
-  dotnet build -nologo -v q -c Release "$ROOT/tests/Tests$p/Tests$p.vbproj" -o "$OUT/tests/$p"
+  dotnet build -nologo -v q -clp:ErrorsOnly -c Release "$ROOT/tests/Tests$p/Tests$p.vbproj" -o "$OUT/tests/$p"
   # The runner runs from the tests' folder, so the program's files (the help text) are beside it.
   cp -u "$XUNIT"/* "$OUT/tests/$p/"
   rm -f "$OUT/tests/$p.xml"

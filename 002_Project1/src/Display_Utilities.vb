@@ -768,6 +768,11 @@ Module Display_Utilities
         DisplayBoxes_Are_Not_Visible = TRUE
         If gNumBoxes <= 0 Then Exit Function
         If IsNothing(g_form) Then Exit Function
+        ' A printer page is drawn whole; its clip bounds read as empty under Mono's printing.
+        If DrawingTo_PRINTER(g_form) Then
+            DisplayBoxes_Are_Not_Visible = FALSE
+            Exit Function
+        End If
         If g_form.VisibleClipBounds.Width < 100 Then Exit Function
         If g_form.IsVisible(50, 50) = FALSE Then Exit Function
         DisplayBoxes_Are_Not_Visible = FALSE

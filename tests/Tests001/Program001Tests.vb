@@ -85,3 +85,42 @@ Public Class Program001Tests
             End Sub)
     End Sub
 End Class
+
+''' <summary>Printing to the PDF printer that printer.sh sets up as the default (pages land in ~/PDF).</summary>
+Public Class Print001Tests
+    Private Shared ReadOnly PdfDir As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+
+    ' Runs the step and returns the page count of the PDF it prints.
+    Private Shared Function PagesPrintedBy(ByVal steps As Action) As Integer
+        IO.Directory.CreateDirectory(PdfDir)
+        Dim before = IO.Directory.GetFiles(PdfDir, "*.pdf")
+        steps()
+        Dim printed As String() = {}
+        Pump(Function()
+                 printed = IO.Directory.GetFiles(PdfDir, "*.pdf").Except(before).ToArray()
+                 Return printed.Length > 0 AndAlso IO.File.ReadAllText(printed(0)).Contains("%%EOF")
+             End Function, 60)
+        Assert.Single(printed)
+        Return Text.RegularExpressions.Regex.Matches(IO.File.ReadAllText(printed(0)), "/Type\s*/Page\b").Count
+    End Function
+
+    <Fact>
+    Public Sub Print_PrintsOnePagePerDisplayBox()
+        Run(Sub()
+                Dim w = Window()
+                Dim messages As List(Of String) = Nothing
+                Dim pages = PagesPrintedBy(Sub() messages = WithModals(Sub() w.Print_button.PerformClick(),
+                                                                         Sub(dialog) dialog.AcceptButton.PerformClick()))
+                Assert.Empty(messages)
+                Assert.Equal(3, pages)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PrintScreen_PrintsTheWindowOnOnePage()
+        Run(Sub()
+                Window()
+                Assert.Equal(1, PagesPrintedBy(Sub() METHOD_Print_Screen_Button()))
+            End Sub)
+    End Sub
+End Class
