@@ -63,29 +63,31 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
         End Sub
     End Class
 
-    Public Class HScrollBarArray
-        Inherits BaseControlArray(Of HScrollBar)
+    ''' <summary>A scroll bar array raises its members' Scroll and KeyDown events.</summary>
+    Public MustInherit Class ScrollBarArray(Of T As ScrollBar)
+        Inherits BaseControlArray(Of T)
         Public Event Scroll As ScrollEventHandler
         Public Event KeyDown As KeyEventHandler
         Public Sub New(ByVal container As IContainer)
             MyBase.New(container)
         End Sub
-        Protected Overrides Sub Join(ByVal member As HScrollBar)
+        Protected Overrides Sub Join(ByVal member As T)
             AddHandler member.Scroll, Sub(s, e) RaiseEvent Scroll(s, e)
             AddHandler member.KeyDown, Sub(s, e) RaiseEvent KeyDown(s, e)
         End Sub
     End Class
 
-    Public Class VScrollBarArray
-        Inherits BaseControlArray(Of VScrollBar)
-        Public Event Scroll As ScrollEventHandler
-        Public Event KeyDown As KeyEventHandler
+    Public Class HScrollBarArray
+        Inherits ScrollBarArray(Of HScrollBar)
         Public Sub New(ByVal container As IContainer)
             MyBase.New(container)
         End Sub
-        Protected Overrides Sub Join(ByVal member As VScrollBar)
-            AddHandler member.Scroll, Sub(s, e) RaiseEvent Scroll(s, e)
-            AddHandler member.KeyDown, Sub(s, e) RaiseEvent KeyDown(s, e)
+    End Class
+
+    Public Class VScrollBarArray
+        Inherits ScrollBarArray(Of VScrollBar)
+        Public Sub New(ByVal container As IContainer)
+            MyBase.New(container)
         End Sub
     End Class
 

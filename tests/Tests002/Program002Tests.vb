@@ -1,9 +1,9 @@
 ''' <summary>Program 002, and through it the shared modules, the setup dialog and the driver stand-in.</summary>
 Public Class Program002Tests
 
-    ' Channels 1 and 2 of the demo device, chosen on the network page.
-    Private Shared Sub ChooseTwoChannels(ByVal w As EndUser_Window)
-        Environment.SetEnvironmentVariable("INET32_CHANNELS", "1,2")
+    ' The demo device's channels in the list, such as "1,2", chosen on the network page.
+    Friend Shared Sub ChooseChannels(ByVal w As EndUser_Window, ByVal list As String)
+        Environment.SetEnvironmentVariable("INET32_CHANNELS", list)
         w.Channels_Button.PerformClick()
     End Sub
 
@@ -24,7 +24,7 @@ Public Class Program002Tests
     <Fact>
     Public Sub Channels_CopiesTheNetworkPageChannelsIntoTheBox()
         Run(Sub()
-                ChooseTwoChannels(Window())
+                ChooseChannels(Window(), "1,2")
                 Assert.Equal(2, gNumDigiCh)
                 Assert.Equal(2, gBox(0).numDisp)
                 Assert.Equal("Vin+1", gBox(0).disp(0).name)
@@ -36,7 +36,7 @@ Public Class Program002Tests
     Public Sub Acquire_FillsEachChannelsArrayWithTheScan()
         Run(Sub()
                 Dim w = Window()
-                ChooseTwoChannels(w)
+                ChooseChannels(w, "1,2")
                 ShortTiming()
                 Acquire(w)
                 Assert.Equal("Start", w.StartStopButton.Text)
@@ -53,7 +53,7 @@ Public Class Program002Tests
     Public Sub Acquire_StopEndsAContinuousAcquisition()
         Run(Sub()
                 Dim w = Window()
-                ChooseTwoChannels(w)
+                ChooseChannels(w, "1,2")
                 DigitizeProcess_SetTimingParams(200, 1, 1000, True, True, True, False, True, False)
                 w.StartStopButton.PerformClick()
                 Assert.Equal("Stop", w.StartStopButton.Text)
@@ -70,8 +70,7 @@ Public Class Program002Tests
     Public Sub Acquire_WithNoChannelsShowsTheMessageAndStartsNothing()
         Run(Sub()
                 Dim w = Window()
-                Environment.SetEnvironmentVariable("INET32_CHANNELS", "0")
-                w.Channels_Button.PerformClick()
+                ChooseChannels(w, "0")
                 Assert.Equal(0, gNumDigiCh)
                 Dim messages = WithModals(Sub() w.StartStopButton.PerformClick())
                 Assert.Equal({"No channels have been selected to digitize."}, messages)
@@ -84,7 +83,7 @@ Public Class Program002Tests
     Public Sub Setup_ShowsTheCurrentValuesAndOkKeepsTheUnchangedOnes()
         Run(Sub()
                 Dim w = Window()
-                ChooseTwoChannels(w)
+                ChooseChannels(w, "1,2")
                 ShortTiming()
                 Dim shown As String() = Nothing
                 WithModals(Sub() w.Setup_Button.PerformClick(),
@@ -134,7 +133,7 @@ Public Class Program002Tests
     Public Sub Scroll_ButtonsChangeBox0sScalesAndKey0Recentres()
         Run(Sub()
                 Dim w = Window()
-                ChooseTwoChannels(w)
+                ChooseChannels(w, "1,2")
                 Dim width = gBox(0).disp(0).dispWidth_xEU
                 w.hPos_increment(0).PerformClick()
                 Assert.NotEqual(width, gBox(0).disp(0).dispWidth_xEU)
@@ -161,16 +160,14 @@ Public Class SaveLoad002Tests
     Public Sub SaveThenLoad_BringsBackTimingChannelsDataAndDisplays()
         Run(Sub()
                 Dim w = Window()
-                Environment.SetEnvironmentVariable("INET32_CHANNELS", "1,2")
-                w.Channels_Button.PerformClick()
+                Program002Tests.ChooseChannels(w, "1,2")
                 DigitizeProcess_SetTimingParams(200, 1, 1000, False, True, True, False, True, False)
                 Acquire(w)
                 Dim saved = gDigiChan(1).dataArrayY.data.Take(200).ToArray()
                 Dim top = gBox(0).disp(1).dispTop_yEu
                 Assert.Empty(WithModals(Sub() w.Save_button.PerformClick()))
 
-                Environment.SetEnvironmentVariable("INET32_CHANNELS", "3")
-                w.Channels_Button.PerformClick()
+                Program002Tests.ChooseChannels(w, "3")
                 DigitizeProcess_SetTimingParams(500, 3, 2000, True, False, False, True, False, False)
                 gBox(0).disp(0).dispTop_yEu = 99
                 Assert.Empty(WithModals(Sub() w.load_button.PerformClick()))
@@ -192,8 +189,7 @@ Public Class SaveLoad002Tests
     Public Sub Load_CountsAndReportsAnUnrecognizedLine()
         Run(Sub()
                 Dim w = Window()
-                Environment.SetEnvironmentVariable("INET32_CHANNELS", "1")
-                w.Channels_Button.PerformClick()
+                Program002Tests.ChooseChannels(w, "1")
                 Assert.Empty(WithModals(Sub() w.Save_button.PerformClick()))
                 Dim file = IO.Path.Combine(DataDir, "Internal.iNt")
                 IO.File.WriteAllText(file, IO.File.ReadAllText(file).Replace("""TimingParams_End""", """gNoSuchSetting"",5" & vbCrLf & """TimingParams_End"""))
@@ -208,8 +204,7 @@ Public Class Display002Tests
     Public Sub Markers_AClickMovesBox0sMarkerToTheClickedX()
         Run(Sub()
                 Dim w = Window()
-                Environment.SetEnvironmentVariable("INET32_CHANNELS", "1,2")
-                w.Channels_Button.PerformClick()
+                Program002Tests.ChooseChannels(w, "1,2")
                 Dim y = (gBox(0).hUpperLabel_Bot_yCoord + gBox(0).hLowerLabel_Top_yCoord) \ 2
                 For Each x In {gBox(0).dispBoxLeft_xCoord + 40, gBox(0).dispBoxLeft_xCoord + 150}
                     Raise(w, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
