@@ -6,7 +6,8 @@ bash "$ROOT/build.sh"
 bash "$ROOT/printer.sh"   # the print tests print to the PDF printer
 OUT="$ROOT/out"
 RT="$OUT/mono32"
-XUNIT="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net452"
+NUGET=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
+XUNIT="$NUGET/xunit.runner.console/2.9.3/tools/net452"
 export MONO_IOMAP=all LD_LIBRARY_PATH="$RT/usr/lib"
 status=0
 for p in 001 002 003; do
