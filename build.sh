@@ -24,7 +24,8 @@ fi
 # The 32-bit runtime: unpacked into out/mono32, never installed (it would replace the 64-bit one).
 if [ ! -x "$RT/usr/bin/mono-sgen" ] || [ ! -e "$RT/usr/lib/libgdiplus.so.0" ]; then
   mkdir -p "$RT/debs"
-  (cd "$RT/debs" && apt-get download mono-runtime-sgen:i386 mono-runtime-common:i386 libgdiplus:i386)
+  debs="mono-runtime-sgen:i386 mono-runtime-common:i386 libgdiplus:i386"
+  (cd "$RT/debs" && { apt-get download $debs || { apt-get update -q && apt-get download $debs; }; })
   for d in "$RT"/debs/*.deb; do dpkg -x "$d" "$RT"; done
 fi
 sed "s|\$mono_libdir|$RT/usr/lib|g" /etc/mono/config > "$RT/config"
@@ -33,7 +34,7 @@ sed "s|\$mono_libdir|$RT/usr/lib|g" /etc/mono/config > "$RT/config"
 gcc -m32 -shared -fPIC -O2 -Wall -o "$OUT/libiNet32.so" "$ROOT/stubs/iNet32/iNet32.c" -lm
 sed -i "s|</configuration>|<dllmap dll=\"iNet32.DLL\" target=\"$OUT/libiNet32.so\"/>\n</configuration>|" "$RT/config"
 
-# The three programs (with the stand-ins in stubs/) and the tests.
+# The three programs, with the stand-ins in stubs/.
 for p in 001 002 003; do
   dotnet build -nologo -v q -clp:ErrorsOnly -c Release "$ROOT/${p}_Project1/src/Project1.vbproj" -o "$OUT/$p"
 done

@@ -114,14 +114,6 @@ static int16_t setField(Addr a, int16_t g, int16_t f, double v) {
     if (c && g == -16 && f == 2) { c->userAddr = (int32_t)v; return 0; }
     if (c && g == -16 && f == 3) { c->userBytes = (int)v; return 0; }
     if (isDriver(a, 2) && g == -6 && f == 1) { pressButton((int)v); return lastErr; }
-    if (isController(a) && g == -12 && f >= 2 && f <= 5) {
-        if (v <= 0) return ERR_FIELD_VALUE_OUT_OF_RANGE;
-        if (f == 2) ptsPerScan = (int)v;
-        if (f == 3) numScans = (int)v;
-        if (f == 4) continuous = (v == ON);
-        if (f == 5) rate = (float)v;
-        return 0;
-    }
     Stored *s = stored(a, g, f, 1);
     if (!s) return ERR_GENERAL;
     s->value = v;
