@@ -750,6 +750,8 @@ Module Display_Utilities
             ' the total box and use that.  The latter case might seem to be the most natural, however for problems like
             ' markers, it's easier to just not draw the very thin bits of pixels which occur during the marginal areas.
 
+            ' Mono does not lay out hidden controls, so the picture box is shown and hidden again to take its anchored bounds.
+            If Not IsNothing(Type.GetType("Mono.Runtime")) Then gBox(bNum).BoxObj.Visible = True : gBox(bNum).BoxObj.Visible = False
             enclosingRectangleF = New System.Drawing.RectangleF(gBox(bNum).BoxObj.Left, gBox(bNum).BoxObj.Top, gBox(bNum).BoxObj.Width, gBox(bNum).BoxObj.Height)
 
         End If

@@ -71,17 +71,15 @@ Public Class Program001Tests
     End Sub
 
     <Fact>
-    Public Sub Resize_RecalculatesTheBoxesToFitTheirPictureBoxes()
+    Public Sub Resize_GrowsAndShrinksTheBoxesWithTheWindow()
         Run(Sub()
                 Dim w = Window()
-                Dim left = gBox(2).dispBoxLeft_xCoord
-                w.Box(2).Left += 40
-                Assert.Equal(left, gBox(2).dispBoxLeft_xCoord)
-                w.Width += 100
-                Assert.True(Pump(Function() gBox(2).dispBoxLeft_xCoord = left + 40, 2))
-                w.Box(2).Left -= 40
-                w.Width -= 100
-                Assert.True(Pump(Function() gBox(2).dispBoxLeft_xCoord = left, 2))
+                Dim right = gBox(0).dispBoxRight_xCoord
+                Dim bottom = gBox(0).hLowerLabel_Top_yCoord
+                w.Size = New Size(w.Width + 100, w.Height + 80)
+                Assert.True(Pump(Function() gBox(0).dispBoxRight_xCoord = right + 100 AndAlso gBox(0).hLowerLabel_Top_yCoord = bottom + 80, 2))
+                w.Size = New Size(w.Width - 100, w.Height - 80)
+                Assert.True(Pump(Function() gBox(0).dispBoxRight_xCoord = right AndAlso gBox(0).hLowerLabel_Top_yCoord = bottom, 2))
             End Sub)
     End Sub
 End Class
