@@ -8,7 +8,7 @@ Public Class Program002Tests
     End Sub
 
     ' A short acquisition: 200 points at 1000 Hz, one scan.
-    Private Shared Sub ShortTiming()
+    Friend Shared Sub ShortTiming()
         DigitizeProcess_SetTimingParams(200, 1, 1000, False, True, True, False, True, False)
     End Sub
 
@@ -161,7 +161,7 @@ Public Class SaveLoad002Tests
         Run(Sub()
                 Dim w = Window()
                 Program002Tests.ChooseChannels(w, "1,2")
-                DigitizeProcess_SetTimingParams(200, 1, 1000, False, True, True, False, True, False)
+                Program002Tests.ShortTiming()
                 Acquire(w)
                 Dim saved = gDigiChan(1).dataArrayY.data.Take(200).ToArray()
                 Dim top = gBox(0).disp(1).dispTop_yEu
