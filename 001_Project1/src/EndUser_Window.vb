@@ -110,7 +110,7 @@ Friend Class EndUser_Window
 		' and half of them, 4096, are frequency points.
 		numPts_Chop_Pow2 = Int(Math.Log(gPtsPerScan_nextDigi) / Math.Log(2))
 		numPts_Chop = (2 ^ numPts_Chop_Pow2) / 2
-		numDecade = numPts_Chop / (gSampleRate_currentData / 2)
+		numDecade = numPts_Chop / (gSampleRate_nextDigi / 2)
 		Call Add_NonDigitizeDisplay_To_OneBox(1, 1, numPts_Chop, gPtsPerScan_nextDigi, numDecade, "fft", gEndUser_GRAPHICS)
 		' END Setup FFT Waveforms Box
 		
@@ -170,7 +170,7 @@ Friend Class EndUser_Window
 					Call hScale_SetPtsPerHscale_OneDisp(boxNum, dispNum, .dataArrayY.ptsPerXunit)
 					Call Plot_Clear_OneDisp(boxNum, dispNum, gEndUser_GRAPHICS)
 					Call Grid_Draw_OneDisp(boxNum, dispNum, gBox(boxNum), gBox(boxNum).disp(dispNum), gEndUser_GRAPHICS)
-					Call Plot_Segment_OneDisp(boxNum, dispNum, gBox(boxNum), gBox(boxNum).disp(dispNum), 0, gDigiChan(cNum).dataArrayY.numValidPts - 1, gEndUser_GRAPHICS)
+					Call Plot_Segment_OneDisp(boxNum, dispNum, gBox(boxNum), gBox(boxNum).disp(dispNum), 0, .dataArrayY.numValidPts - 1, gEndUser_GRAPHICS)
 				End With
 				
 			End If
@@ -196,9 +196,9 @@ Friend Class EndUser_Window
 					' channel 0 must already hold this range when channel 1's segment arrives.
 					.dataArrayX.data(i) = gDigiChan(0).dataArrayY.data(i)
 					.dataArrayY.data(i) = gDigiChan(1).dataArrayY.data(i)
-					' numValidPts holds the last point number written, not a count.
-					.dataArrayX.numValidPts = segmentEnd_ptNum
-					.dataArrayY.numValidPts = segmentEnd_ptNum
+					' numValidPts counts the points written so far.
+					.dataArrayX.numValidPts = segmentEnd_ptNum + 1
+					.dataArrayY.numValidPts = segmentEnd_ptNum + 1
 				Next 
 				' END Copy the two Vin channels into one stream
 				
@@ -333,7 +333,7 @@ Friend Class EndUser_Window
 				WriteLine(FileNum, i, "gAnalysis_Min_PtNum", gAnalysis_Min_PtNum(i))
 				WriteLine(FileNum, i, "gAnalysis_Max_PtNum", gAnalysis_Max_PtNum(i))
 			Next 
-			If ErrNum <> 0 Then Exit Sub
+			If ErrNum <> 0 Then FileClose(FileNum) : Exit Sub
 			
 			WriteLine(FileNum, 0, "EndUser_End", 0)
 		Else

@@ -649,6 +649,7 @@ cleanExit:
         'Detach the Channels from the Driver ram buffers
 
         Digitize_iNet_Data = VbDataBuffers_DetachFromDLLUserBuffers(numDigiCh, digiChAddr)
+        If fnVal Then Digitize_iNet_Data = fnVal
     End Function
 
     Public Sub DigitizeProcess_WaitTillDone()

@@ -921,8 +921,8 @@ Module Display_Utilities
                     Call iNet_VB_GetFieldcStr(gDigiChan(c), -6, 3, .name)
 
                     'Save this for future reference
-                    gDigiChan(d).bNum = bNum
-                    gDigiChan(d).dNum = d
+                    gDigiChan(c).bNum = bNum
+                    gDigiChan(c).dNum = d
                     Call LastDisplay_Initialize(bNum, displayType, g_form)
                 End With
             Next c
@@ -1613,7 +1613,7 @@ Part1:
                     If desiredStartPoint < 0 Then desiredStartPoint = 0
                     ' The start point is clamped to the data. A start exactly at numPts is pulled
                     ' back to the last valid point.
-                    If desiredStartPoint > numPts Then desiredStartPoint = numPts - 1
+                    If desiredStartPoint >= numPts Then desiredStartPoint = numPts - 1
                     ' If the start point is unchanged, the displays and the screen are left alone;
                     ' hPos_scroll_lastValue has already been updated.
                     If leftmostPoint = desiredStartPoint Then Exit Sub

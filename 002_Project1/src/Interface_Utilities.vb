@@ -108,7 +108,7 @@ iNetErrFunction_Error:
 
     Public Function OSErr_TO_iNetError(ByVal osErr As Integer) As Integer
 
-        If ErrorToString() Then
+        If Err.Number Then
             MsgBox("Error in OSErr_TO_iNetError function")
             OSErr_TO_iNetError = 1
         Else
@@ -225,6 +225,8 @@ ionWiringFunction_Error:
         vbStrLength = VB_string.Length
 
         If vbStrLength > cStrLength - 1 Then
+            dest_cStrInfo.Free()
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(vbStr_addr)
             Error("cStr in Copy_VbStr_TO_cStr() needs to be longer")
         End If
         ' Length + 1 bytes are copied so the terminating zero comes along: "abc" copies 4 bytes.
@@ -862,6 +864,7 @@ ionWiringFunction_Error:
         Exit Sub
 
 CatchFileOpenSaveErrors_here:
+        FileClose(resp_L)
         If n_ATExit = 0 Then
             MsgBox(Err.Description)
         Else

@@ -319,7 +319,7 @@ Module Macro_Utilities
         ByVal modNum As Byte, ByVal chanNum As Byte) As Short
         '------------------------------------------------------------------------
         'This is how you discover what type of board is present on the given channel.
-        GET_SENSOR_TYPE = iNet_int32(netNum, 0, 1, chanNum, -3, 1, 1, 0)
+        GET_SENSOR_TYPE = iNet_int32(netNum, deviceNum, modNum, chanNum, -3, 1, 1, 0)
     End Function
 
 '***********************************************************************************

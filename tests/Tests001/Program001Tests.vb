@@ -44,6 +44,7 @@ Public Class Program001Tests
                 With gBox(2).disp(0)
                     Assert.Equal(gDigiChan(0).dataArrayY.data(100), .dataArrayX.data(100))
                     Assert.Equal(gDigiChan(1).dataArrayY.data(100), .dataArrayY.data(100))
+                    Assert.Equal({1024, 1024}, {.dataArrayX.numValidPts, .dataArrayY.numValidPts})
                 End With
                 Dim notes = w.Notes.Text
                 Assert.Contains(Format(Today, "Long Date"), notes)

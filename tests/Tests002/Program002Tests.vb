@@ -196,6 +196,28 @@ Public Class SaveLoad002Tests
                 Assert.Equal({"We hit  1 lines of unrecognized data."}, WithModals(Sub() w.load_button.PerformClick()))
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub Load_StopsAtADriverErrorAndClosesTheFileAfterAReadError()
+        Run(Sub()
+                Dim w = Window()
+                Program002Tests.ChooseChannels(w, "1")
+                Assert.Empty(WithModals(Sub() w.Save_button.PerformClick()))
+                Dim file = IO.Path.Combine(DataDir, "Internal.iNt")
+
+                ' Without the driver's saved state the load stops before it reads the file.
+                IO.File.Delete(IO.Path.Combine(DataDir, "iNet32_state.bin"))
+                gNumScans = 7
+                Assert.Equal({"We hit an error at ss23"}, WithModals(Sub() w.load_button.PerformClick()))
+                Assert.Equal(7, gNumScans)
+
+                ' A value that will not convert ends the load, and the file is closed again.
+                Assert.Empty(WithModals(Sub() w.Save_button.PerformClick()))
+                IO.File.WriteAllText(file, Text.RegularExpressions.Regex.Replace(IO.File.ReadAllText(file), """gNumScans"",\d+", """gNumScans"",""x"""))
+                Assert.Single(WithModals(Sub() w.load_button.PerformClick()))
+                Assert.Empty(WithModals(Sub() w.Save_button.PerformClick()))
+            End Sub)
+    End Sub
 End Class
 
 Public Class Display002Tests
