@@ -186,7 +186,7 @@ Public Class SaveLoad002Tests
     End Sub
 
     <Fact>
-    Public Sub Load_CountsAndReportsAnUnrecognizedLine()
+    Public Sub Load_ReportsUnrecognizedLinesStopsAtADriverErrorAndClosesTheFileAfterAReadError()
         Run(Sub()
                 Dim w = Window()
                 Program002Tests.ChooseChannels(w, "1")
@@ -194,16 +194,6 @@ Public Class SaveLoad002Tests
                 Dim file = IO.Path.Combine(DataDir, "Internal.iNt")
                 IO.File.WriteAllText(file, IO.File.ReadAllText(file).Replace("""TimingParams_End""", """gNoSuchSetting"",5" & vbCrLf & """TimingParams_End"""))
                 Assert.Equal({"We hit  1 lines of unrecognized data."}, WithModals(Sub() w.load_button.PerformClick()))
-            End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub Load_StopsAtADriverErrorAndClosesTheFileAfterAReadError()
-        Run(Sub()
-                Dim w = Window()
-                Program002Tests.ChooseChannels(w, "1")
-                Assert.Empty(WithModals(Sub() w.Save_button.PerformClick()))
-                Dim file = IO.Path.Combine(DataDir, "Internal.iNt")
 
                 ' Without the driver's saved state the load stops before it reads the file.
                 IO.File.Delete(IO.Path.Combine(DataDir, "iNet32_state.bin"))
