@@ -1,8 +1,8 @@
 ''' <summary>
 ''' Every call here goes through iNet_int32, iNet_flt32 or iNet_VB_cString with the same eight
 ''' arguments: network, device, module, channel, setting group, field, an operation code, and a
-''' value. Where a Get and a Set address the same group and field, the Get passes 1 and the Set
-''' passes 2 as the operation code, and the Get's value argument is 0.
+''' value. Where a Get and a Set address the same group and field, the Get passes intention_getValue
+''' and the Set intention_setValue as the operation code, and the Get's value argument is 0.
 ''' </summary>
 Module Macro_Utilities
 '***********************************************************************************
@@ -14,10 +14,8 @@ Module Macro_Utilities
         'panel scope displays are currently updating.
         '------------------------------------------------------------------------
         Dim returnedValue As Short
-        ' This reads field 1 of setting group -12 on device 0, module 1, channel 12. The same
-        ' group holds the network's scan parameters used below: field 2 points per scan, 3 number
-        ' of scans, 4 scan mode, 5 sample rate, 7 bits per second and 8 switching.
-        returnedValue = iNet_int32(netNum, 0, 1, 12, -12, 1, 1, 0)
+        ' The same timing group holds the network's scan parameters used below.
+        returnedValue = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Timing, fldNum_Timing_digitizeOnOff, intention_getValue, 0)
         ' Only a reply of exactly 1 counts as digitizing. Any other reply, including an error
         ' value, reports 0, so a caller cannot tell stopped from failed with this call.
         If (returnedValue = 1) Then
@@ -32,7 +30,7 @@ Module Macro_Utilities
     Function DISABLE_ALL_CHANNEL_DIGITIZING(ByVal netNum As Byte) As Short
         'This disables sampling for all sensors on the given network.
         '------------------------------------------------------------------------
-        DISABLE_ALL_CHANNEL_DIGITIZING = iNet_int32(netNum, 1, 1, 1, 1, 1, 4005, 0)
+        DISABLE_ALL_CHANNEL_DIGITIZING = iNet_int32(netNum, 1, 1, 1, 1, 1, intention_DisableAllChannelDigitizing, 0)
     End Function
 
 '***********************************************************************************
@@ -41,11 +39,9 @@ Module Macro_Utilities
         ByVal moduleNum As Byte, ByVal chanNum As Byte) As Short
         'This disables sampling for a given sensor on the given network.
         '------------------------------------------------------------------------
-        Dim returnedValue As Short
         ' This uses the same address as ENABLE_CHANNEL_DIGITIZATION. Only the value written
-        ' differs: 2 here and 1 there.
-        returnedValue = iNet_int32(netNum, deviceNum, moduleNum, chanNum, -7, 1, 2, 2)
-        DISABLE_CHANNEL_DIGITIZATION = returnedValue
+        ' differs: Off here and On there.
+        DISABLE_CHANNEL_DIGITIZATION = iNet_int32(netNum, deviceNum, moduleNum, chanNum, sgt_Display, fldNum_Display_dispOnOff, intention_setValue, ion_gOnOffPopup_Off)
     End Function
 
 '***********************************************************************************
@@ -57,7 +53,7 @@ Module Macro_Utilities
         'threads terminated. This will unwind all threads which allows the program to
         'cleanly unload when the VB end statement is issued.
         '------------------------------------------------------------------------
-        DISPOSE_OF_ALL_NETWORK_STATE = iNet_int32(0, 0, 1, 1, 1, 1, 8024, 0)
+        DISPOSE_OF_ALL_NETWORK_STATE = iNet_int32(0, 0, 1, 1, 1, 1, intention_disposeOfNetworkState, 0)
     End Function
 
 '***********************************************************************************
@@ -65,7 +61,7 @@ Module Macro_Utilities
     Function DONT_SHOW_MESSAGE_DIALOG_UPON_ERROR() As Short
 
         '------------------------------------------------------------------------
-        DONT_SHOW_MESSAGE_DIALOG_UPON_ERROR = iNet_int32(0, 0, 0, 0, 0, 0, 8001, 0)
+        DONT_SHOW_MESSAGE_DIALOG_UPON_ERROR = iNet_int32(0, 0, 0, 0, 0, 0, intention_NoShowAlertOnError, 0)
     End Function
 
 '***********************************************************************************
@@ -73,14 +69,14 @@ Module Macro_Utilities
     Sub SET_UP_DIGITIZATION()
         'Call this automatically before calling SET_SCAN_PARAMS()
         '------------------------------------------------------------------------
-        iNet_int32(0, 0, 0, 0, 0, 0, 8044, 0)
+        iNet_int32(0, 0, 0, 0, 0, 0, intention_SetUpDigitization, 0)
     End Sub
 
 '***********************************************************************************
 
     Sub SET_DEMO_MODE(ByVal demoMode As Short)
         '------------------------------------------------------------------------
-        iNet_int32(0, 0, 0, 0, 0, 0, 8037, demoMode)
+        iNet_int32(0, 0, 0, 0, 0, 0, intention_SetDemoMode, demoMode)
     End Sub
 
 '***********************************************************************************
@@ -117,11 +113,9 @@ Module Macro_Utilities
         'This enables sampling for a given sensor on the given network.
         'This does not start the sampling process. For that you have to call StartADC
         '------------------------------------------------------------------------
-        Dim returnedValue As Short
-        ' The value 1 selects enabling, while DISABLE_CHANNEL_DIGITIZATION writes 2 to the same
+        ' The value On selects enabling, while DISABLE_CHANNEL_DIGITIZATION writes Off to the same
         ' address. Starting acquisition is a separate step.
-        returnedValue = iNet_int32(netNum, deviceNum, moduleNum, chanNum, -7, 1, 2, 1)
-        ENABLE_CHANNEL_DIGITIZATION = returnedValue
+        ENABLE_CHANNEL_DIGITIZATION = iNet_int32(netNum, deviceNum, moduleNum, chanNum, sgt_Display, fldNum_Display_dispOnOff, intention_setValue, ion_gOnOffPopup_On)
     End Function
 
 '***********************************************************************************
@@ -131,7 +125,7 @@ Module Macro_Utilities
         '------------------------------------------------------------------------
         'Do not need to set the group number and field number. They are
         'always 1 and 1 for module = 1 and channel = 1.
-        GET_CHANNEL_DIRECTION = iNet_int32(netNum, deviceNum, moduleNum, chanNum, 1, 1, 8021, 0)
+        GET_CHANNEL_DIRECTION = iNet_int32(netNum, deviceNum, moduleNum, chanNum, 1, 1, intention_GetChannelDirection, 0)
     End Function
 
 '***********************************************************************************
@@ -142,7 +136,7 @@ Module Macro_Utilities
         'These can be only bit settings and Not ULONG's, FLOATS, or DOUBLE's.
         '------------------------------------------------------------------------
         GET_CHANNEL_VALUE_VbString = iNet_VB_cString _
-                                   (netNum, deviceNum, moduleNum, chanNum, -6, 1, 1, VB_string)
+                                   (netNum, deviceNum, moduleNum, chanNum, sgt_General, fldNum_General_valueEU, intention_getValue, VB_string)
     End Function
 
 '***********************************************************************************
@@ -153,7 +147,7 @@ Module Macro_Utilities
         'Returns the present engineering units on the channel.
         '------------------------------------------------------------------------
         GET_CHANNEL_VALUE_FLT32 = iNet_flt32 _
-        (netNum, deviceNum, moduleNum, chanNum, -6, 1, 1, 0)
+        (netNum, deviceNum, moduleNum, chanNum, sgt_General, fldNum_General_valueEU, intention_getValue, 0)
     End Function
 
 '***********************************************************************************
@@ -164,7 +158,7 @@ Module Macro_Utilities
         'Returns the present bit setting or count as a 32 bit Integer.
         '------------------------------------------------------------------------
         GET_CHANNEL_VALUE_INT32 = iNet_int32 _
-                                  (netNum, deviceNum, moduleNum, chanNum, -6, 1, 1, 0)
+                                  (netNum, deviceNum, moduleNum, chanNum, sgt_General, fldNum_General_valueEU, intention_getValue, 0)
     End Function
 
 '***********************************************************************************
@@ -172,7 +166,7 @@ Module Macro_Utilities
     Function GET_SCAN_MODE(ByVal netNum As Byte) As Short
 
         '------------------------------------------------------------------------
-        GET_SCAN_MODE = iNet_int32(netNum, 0, 1, 12, -12, 4, 1, 0)
+        GET_SCAN_MODE = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Timing, fldNum_Timing_scanMode, intention_getValue, 0)
     End Function
 
 '***********************************************************************************
@@ -182,7 +176,7 @@ Module Macro_Utilities
         ByVal settingGroupNum As Short, ByVal fieldNum As Short) As Short
         '------------------------------------------------------------------------
         GET_NATIVE_STORAGE_TYPE = iNet_int32 _
-        (netNum, deviceNum, moduleNum, chanNum, settingGroupNum, fieldNum, 8, 0)
+        (netNum, deviceNum, moduleNum, chanNum, settingGroupNum, fieldNum, intention_nativeStorageType, 0)
     End Function
 
 '***********************************************************************************
@@ -190,7 +184,7 @@ Module Macro_Utilities
     Function GET_NETWORK_BPS(ByVal netNum As Byte) As Integer
 
         '------------------------------------------------------------------------
-        GET_NETWORK_BPS = iNet_int32(netNum, 0, 1, 12, -12, 7, 1, 0)
+        GET_NETWORK_BPS = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Timing, fldNum_Timing_network_bps, intention_getValue, 0)
 
     End Function
 
@@ -199,14 +193,14 @@ Module Macro_Utilities
     Function GET_NUMBER_OF_CHANNELS(ByVal netNum As Byte, ByVal deviceNum As Byte, _
         ByVal moduleNum As Byte) As Short
         '------------------------------------------------------------------------
-        GET_NUMBER_OF_CHANNELS = iNet_int32(netNum, deviceNum, moduleNum, 1, 1, 1, 8012, 0)
+        GET_NUMBER_OF_CHANNELS = iNet_int32(netNum, deviceNum, moduleNum, 1, 1, 1, intention_GetNumChannels, 0)
     End Function
 
 '***********************************************************************************
 
     Function GET_NUMBER_OF_DEVICES(ByVal netNum As Byte) As Short
         '------------------------------------------------------------------------
-        GET_NUMBER_OF_DEVICES = iNet_int32(netNum, 0, 1, 1, 1, 1, 8010, 0)
+        GET_NUMBER_OF_DEVICES = iNet_int32(netNum, 0, 1, 1, 1, 1, intention_GetNumDevices, 0)
     End Function
 
 '***********************************************************************************
@@ -214,21 +208,21 @@ Module Macro_Utilities
     Function GET_NUMBER_OF_FIELDS(ByVal netNum As Byte, ByVal deviceNum As Byte, _
         ByVal moduleNum As Byte, ByVal chanNum As Byte, ByRef settingGroupNum As Short) As Short
         '------------------------------------------------------------------------
-        GET_NUMBER_OF_FIELDS = iNet_int32(netNum, deviceNum, moduleNum, chanNum, settingGroupNum, 1, 8014, 0)
+        GET_NUMBER_OF_FIELDS = iNet_int32(netNum, deviceNum, moduleNum, chanNum, settingGroupNum, 1, intention_GetNumFields, 0)
     End Function
 
 '***********************************************************************************
 
     Function GET_NUMBER_OF_MODULES(ByVal netNum As Byte, ByVal deviceNum As Byte) As Short
         '------------------------------------------------------------------------
-        GET_NUMBER_OF_MODULES = iNet_int32(netNum, deviceNum, 1, 1, 1, 1, 8011, 0)
+        GET_NUMBER_OF_MODULES = iNet_int32(netNum, deviceNum, 1, 1, 1, 1, intention_GetNumModules, 0)
     End Function
 
 '***********************************************************************************
 
     Function GET_NUMBER_OF_NETWORKS() As Short
         '------------------------------------------------------------------------
-        GET_NUMBER_OF_NETWORKS = iNet_int32(0, 0, 1, 1, 1, 1, 8009, 0)
+        GET_NUMBER_OF_NETWORKS = iNet_int32(0, 0, 1, 1, 1, 1, intention_GetNumNetworks, 0)
     End Function
 
 '***********************************************************************************
@@ -238,7 +232,7 @@ Module Macro_Utilities
         ByVal settingGroupNum As Short, ByVal fieldNum As Short) As Short
         '------------------------------------------------------------------------
         GET_NUMBER_OF_POPUP_ITEMS = iNet_int32(netNum, deviceNum, moduleNum, chanNum, _
-                                  settingGroupNum, fieldNum, 8018, 0)
+                                  settingGroupNum, fieldNum, intention_Get_NumPopupItems, 0)
     End Function
 
 '***********************************************************************************
@@ -249,7 +243,7 @@ Module Macro_Utilities
         'of the acquisition. Once the threshold is reached and the data
         'written to disk all data after that is ignored.
         '------------------------------------------------------------------------
-        GET_NUMBER_OF_SCANS = iNet_int32(netNum, 0, 1, 12, -12, 3, 1, 0)
+        GET_NUMBER_OF_SCANS = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Timing, fldNum_Timing_noOfScans, intention_getValue, 0)
     End Function
 
 '***********************************************************************************
@@ -257,7 +251,7 @@ Module Macro_Utilities
     Function GET_NUMBER_OF_SETTINGS(ByVal netNum As Byte, ByVal deviceNum As Byte, _
         ByVal moduleNum As Byte, ByVal chanNum As Byte) As Short
         '------------------------------------------------------------------------
-        GET_NUMBER_OF_SETTINGS = iNet_int32(netNum, deviceNum, moduleNum, chanNum, 1, 1, 8013, 0)
+        GET_NUMBER_OF_SETTINGS = iNet_int32(netNum, deviceNum, moduleNum, chanNum, 1, 1, intention_GetNumSettings, 0)
     End Function
 
 '***********************************************************************************
@@ -265,12 +259,13 @@ Module Macro_Utilities
     Function GET_POINTS_PER_SCAN(ByVal netNum As Byte) As Long
 
         '------------------------------------------------------------------------
-        GET_POINTS_PER_SCAN = iNet_int32(netNum, 0, 1, 12, -12, 2, 1, 0)
+        GET_POINTS_PER_SCAN = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Timing, fldNum_Timing_ptsPerScan, intention_getValue, 0)
     End Function
 
     ''' <summary>
-    ''' Reads address names from a block of fixed 16-byte ANSI slots. Operation 8020 returns the
-    ''' block's start address as an integer. The caller's array is replaced, not filled in place.
+    ''' Reads address names from a block of fixed 16-byte ANSI slots.
+    ''' intention_Get_AddrNamesStringArray returns the block's start address as an integer. The
+    ''' caller's array is replaced, not filled in place.
     ''' </summary>
     Function GET_ARRAY_OF_ADDRESS_NAMES_VB(ByVal netNum As Byte, ByVal deviceNum As Byte, _
         ByVal moduleNum As Byte, ByVal chanNum As Byte, ByVal settingGroupNum As Short, _
@@ -287,7 +282,7 @@ Module Macro_Utilities
         '----------------------------------------------------------------------------
 
         LP_TO_STRING_PTR = iNet_int32 _
-            (netNum, deviceNum, moduleNum, chanNum, settingGroupNum, fieldNum, 8020, 0)
+            (netNum, deviceNum, moduleNum, chanNum, settingGroupNum, fieldNum, intention_Get_AddrNamesStringArray, 0)
 
         ' ReDim allocates seven elements, indexes 0 to 6, and drops whatever array the caller
         ' passed in. The loop below fills 0 to 5, so index 6 stays Nothing.
@@ -310,7 +305,7 @@ Module Macro_Utilities
     Function GET_SAMPLE_RATE_IN_HZ(ByVal netNum As Byte) As Double
 
         '------------------------------------------------------------------------
-        GET_SAMPLE_RATE_IN_HZ = iNet_flt32(netNum, 0, 1, 12, -12, 5, 1, 0)
+        GET_SAMPLE_RATE_IN_HZ = iNet_flt32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Timing, fldNum_Timing_sampleRate, intention_getValue, 0)
     End Function
 
 '***********************************************************************************
@@ -319,7 +314,7 @@ Module Macro_Utilities
         ByVal modNum As Byte, ByVal chanNum As Byte) As Short
         '------------------------------------------------------------------------
         'This is how you discover what type of board is present on the given channel.
-        GET_SENSOR_TYPE = iNet_int32(netNum, deviceNum, modNum, chanNum, -3, 1, 1, 0)
+        GET_SENSOR_TYPE = iNet_int32(netNum, deviceNum, modNum, chanNum, sgt_VinHardware, fldNum_Vin_sensorType, intention_getValue, 0)
     End Function
 
 '***********************************************************************************
@@ -327,7 +322,7 @@ Module Macro_Utilities
     Function GET_START_TIME_IN_SEC(ByVal netNum As Byte) As Double
 
         '------------------------------------------------------------------------
-        GET_START_TIME_IN_SEC = iNet_flt32(netNum, 0, 1, 12, -13, 4, 1, 0)
+        GET_START_TIME_IN_SEC = iNet_flt32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Trigger, fldNum_Trigger_preTrigSec, intention_getValue, 0)
     End Function
 
 '***********************************************************************************
@@ -335,14 +330,14 @@ Module Macro_Utilities
     Function GET_SHOW_MESSAGE_UPON_ERROR_STATUS() As Short
 
         '------------------------------------------------------------------------
-        GET_SHOW_MESSAGE_UPON_ERROR_STATUS = iNet_int32(0, 0, 0, 0, 0, 0, 8002, 0)
+        GET_SHOW_MESSAGE_UPON_ERROR_STATUS = iNet_int32(0, 0, 0, 0, 0, 0, intention_GetShowAlertOnErrorStatus, 0)
     End Function
 
 '***********************************************************************************
 
     Function GET_SWITCHING(ByVal netNum As Byte) As Short
         '------------------------------------------------------------------------
-        GET_SWITCHING = iNet_int32(netNum, 0, 1, 12, -12, 8, 1, 0)
+        GET_SWITCHING = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Timing, fldNum_Timing_switching, intention_getValue, 0)
     End Function
 
 '***********************************************************************************
@@ -352,7 +347,7 @@ Module Macro_Utilities
         ByVal settingGroupNum As Short, ByVal fieldNum As Short) As Short
         '------------------------------------------------------------------------
         GET_USER_INTERFACE_CATAGORY = iNet_int32 _
-        (netNum, deviceNum, moduleNum, chanNum, settingGroupNum, fieldNum, 8017, 0)
+        (netNum, deviceNum, moduleNum, chanNum, settingGroupNum, fieldNum, intention_Get_UI_Catagory, 0)
     End Function
 
 '***********************************************************************************
@@ -362,7 +357,7 @@ Module Macro_Utilities
         ByVal settingGroupNum As Short, ByVal fieldNum As Short) As Short
         '------------------------------------------------------------------------
         GET_USER_INTERFACE_TYPE = iNet_int32 _
-        (netNum, deviceNum, moduleNum, chanNum, settingGroupNum, fieldNum, 6, 0)
+        (netNum, deviceNum, moduleNum, chanNum, settingGroupNum, fieldNum, intention_getUserInterfaceType, 0)
     End Function
 
 '***********************************************************************************
@@ -371,7 +366,7 @@ Module Macro_Utilities
         'This locks all INET memory so that other threads cannot muck around
         'with it while we are looking at something or pointing to it, etc.
         '========================================================================
-        LOCK_INTERNAL_INET_MEMORY = iNet_int32(0, 0, 0, 0, 0, 0, 8041, 0)
+        LOCK_INTERNAL_INET_MEMORY = iNet_int32(0, 0, 0, 0, 0, 0, intention_lockInternalMemory, 0)
     End Function
 
 '***********************************************************************************
@@ -379,13 +374,9 @@ Module Macro_Utilities
     Function PRESS_iNet_BUTTON(ByVal specificButton As Short) As Short
         'Presses a specific screen button in a non-blocking iNet style.
         '-------------------------------------------------------------------------
-        Dim returnedValue As Short
-
-        ' A button press is sent as a channel write, using group -6 with operation 2, the same
-        ' form SET_CHANNEL_VALUE_INT32 uses. It is addressed to network 0, device 0, module 1,
-        ' channel 2, with the button number as the value.
-        returnedValue = iNet_int32(0, 0, 1, 2, -6, 1, 2, specificButton)
-        PRESS_iNet_BUTTON = returnedValue
+        ' A button press is sent as a channel value write, the same form SET_CHANNEL_VALUE_INT32
+        ' uses, to the driver's push-button channel, with the button number as the value.
+        PRESS_iNet_BUTTON = iNet_int32(netNum_DRIVER, 0, 1, driver_ChanNum_PushButton, sgt_General, fldNum_General_valueEU, intention_setValue, specificButton)
     End Function
 
 '***********************************************************************************
@@ -397,7 +388,7 @@ Module Macro_Utilities
         Dim secondsString As String
 
         '------------------------------------------------------------------------
-        iNet_VB_cString(netNum, 0, 1, 11, -6, 1, 1, secondsString)
+        iNet_VB_cString(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C11_Time, sgt_General, fldNum_General_valueEU, intention_getValue, secondsString)
         ' Val reads only the leading numeric part and always uses a period as the decimal
         ' separator, whatever the regional settings. "12.5 s" gives 12.5. An empty, Nothing or
         ' non-numeric string gives 0, so a failed read looks the same as time zero.
@@ -408,7 +399,7 @@ Module Macro_Utilities
 
     Function SERVICE_ALL_DIGITIZE_BUFFERS() As Short
         '------------------------------------------------------------------------
-        SERVICE_ALL_DIGITIZE_BUFFERS = iNet_int32(0, 0, 1, 1, 1, 1, 8028, 0)
+        SERVICE_ALL_DIGITIZE_BUFFERS = iNet_int32(0, 0, 1, 1, 1, 1, intention_serviceAllDigitizeBuffers, 0)
     End Function
 
 '***********************************************************************************
@@ -417,7 +408,7 @@ Module Macro_Utilities
         ByVal moduleNum As Byte, ByVal chanNum As Byte, ByVal VB_string As String) As Short
         '------------------------------------------------------------------------
         SET_CHANNEL_VALUE_VbString = iNet_VB_cString _
-                                   (netNum, deviceNum, moduleNum, chanNum, -6, 1, 2, VB_string)
+                                   (netNum, deviceNum, moduleNum, chanNum, sgt_General, fldNum_General_valueEU, intention_setValue, VB_string)
     End Function
 
     Function SET_CHANNEL_VALUE_FLT32(ByVal netNum As Byte, ByVal deviceNum As Byte, _
@@ -426,9 +417,9 @@ Module Macro_Utilities
         '------------------------------------------------------------------------
         Dim returnedValue As Double
 
-        ' This is the same channel-value address as the integer and string setters (group -6,
-        ' field 1, operation 2), but the value is passed as floating point.
-        returnedValue = iNet_flt32(netNum, deviceNum, moduleNum, chanNum, -6, 1, 2, newValue_flt32)
+        ' This is the same channel-value address as the integer and string setters, but the value
+        ' is passed as floating point.
+        returnedValue = iNet_flt32(netNum, deviceNum, moduleNum, chanNum, sgt_General, fldNum_General_valueEU, intention_setValue, newValue_flt32)
         ' CShort rounds to the nearest whole number with halves going to even, so 2.5 gives 2 and
         ' 3.5 gives 4. It throws OverflowException outside -32768 to 32767.
         SET_CHANNEL_VALUE_FLT32 = CShort(returnedValue)
@@ -438,10 +429,7 @@ Module Macro_Utilities
     ByVal moduleNum As Byte, ByVal chanNum As Byte, ByVal newValue_int32 As Integer) As Short
         'Sets an integer value on a channel.
         '------------------------------------------------------------------------
-        Dim returnedValue As Short
-
-        returnedValue = iNet_int32(netNum, deviceNum, moduleNum, chanNum, -6, 1, 2, newValue_int32)
-        SET_CHANNEL_VALUE_INT32 = returnedValue
+        SET_CHANNEL_VALUE_INT32 = iNet_int32(netNum, deviceNum, moduleNum, chanNum, sgt_General, fldNum_General_valueEU, intention_setValue, newValue_int32)
     End Function
 
 '***********************************************************************************
@@ -450,11 +438,7 @@ Module Macro_Utilities
         'This sets the data storage file header for the real time (CONTINUOUS) vs.
         'not real time (TRANSIENT) at a later date.
         '------------------------------------------------------------------------
-        Dim returnedValue As Short
-
-        ' Writes field 4 of group -12, the same field GET_SCAN_MODE reads.
-        returnedValue = iNet_int32(netNum, 0, 1, 12, -12, 4, 2, continuousMode)
-        SET_SCAN_MODE = returnedValue
+        SET_SCAN_MODE = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Timing, fldNum_Timing_scanMode, intention_setValue, continuousMode)
     End Function
 
 '***********************************************************************************
@@ -462,11 +446,7 @@ Module Macro_Utilities
     Function SET_NETWORK_BPS(ByVal netNum As Byte, ByVal new_Network_BPS As Integer) As Short
 
         '------------------------------------------------------------------------
-        Dim returned_B_P_S As Short
-
-        ' Writes field 7, the one GET_NETWORK_BPS reads.
-        returned_B_P_S = iNet_int32(netNum, 0, 1, 12, -12, 7, 2, new_Network_BPS)
-        SET_NETWORK_BPS = returned_B_P_S
+        SET_NETWORK_BPS = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Timing, fldNum_Timing_network_bps, intention_setValue, new_Network_BPS)
     End Function
 
 '***********************************************************************************
@@ -474,11 +454,7 @@ Module Macro_Utilities
     Function SET_NUMBER_OF_SCANS(ByVal netNum As Byte, ByVal numberOfScans As Long) As Short
 
         '------------------------------------------------------------------------
-        Dim returnedValue As Short
-
-        ' Writes field 3, the count GET_NUMBER_OF_SCANS reads back.
-        returnedValue = iNet_int32(netNum, 0, 1, 12, -12, 3, 2, numberOfScans)
-        SET_NUMBER_OF_SCANS = returnedValue
+        SET_NUMBER_OF_SCANS = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Timing, fldNum_Timing_noOfScans, intention_setValue, numberOfScans)
     End Function
 
 '***********************************************************************************
@@ -489,12 +465,9 @@ Module Macro_Utilities
         'set up the variable arguments to be passed
         'This is a place holder for the 1 or 0. (1 = yes overflow alert, 0 = no overflow alert)
         '------------------------------------------------------------------------
-        Dim returnedValue As Short
-
-        ' This call takes no network number. The option always goes to network 0, channel 3,
-        ' setting group -18, field 7. SET_SAVE_DATA uses field 6 of the same group.
-        returnedValue = iNet_int32(0, 0, 1, 3, -18, 7, 2, overflowAlertOption)
-        SET_OVERFLOW_ALERT = returnedValue
+        ' This call takes no network number. The option always goes to the driver's record
+        ' options, where SET_SAVE_DATA also writes.
+        SET_OVERFLOW_ALERT = iNet_int32(netNum_DRIVER, 0, 1, driver_ChanNum_RecordOptions, sgt_RecordOptions, fldNum_RecordOptions_overflowAlert, intention_setValue, overflowAlertOption)
     End Function
 
 '***********************************************************************************
@@ -502,11 +475,7 @@ Module Macro_Utilities
     Function SET_POINTS_PER_SCAN(ByVal netNum As Byte, ByVal numberOfPointsPerScan As Integer) As Short
         'This is used in TEST PARAMETERS and is used to set the number of points in every scan.
         '------------------------------------------------------------------------
-        Dim returnedValue As Short  'Its a positive integer.
-
-        ' Writes field 2, the one GET_POINTS_PER_SCAN reads.
-        returnedValue = iNet_int32(netNum, 0, 1, 12, -12, 2, 2, numberOfPointsPerScan)
-        SET_POINTS_PER_SCAN = returnedValue
+        SET_POINTS_PER_SCAN = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Timing, fldNum_Timing_ptsPerScan, intention_setValue, numberOfPointsPerScan)
     End Function
 
 '***********************************************************************************
@@ -516,8 +485,7 @@ Module Macro_Utilities
         '------------------------------------------------------------------------
         Dim returnedValue As Single
 
-        ' Writes field 5, the one GET_SAMPLE_RATE_IN_HZ reads.
-        returnedValue = iNet_flt32(netNum, 0, 1, 12, -12, 5, 2, newSampleRate_Hz)
+        returnedValue = iNet_flt32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Timing, fldNum_Timing_sampleRate, intention_setValue, newSampleRate_Hz)
         ' The same CShort rounding and overflow rules apply here as in SET_CHANNEL_VALUE_FLT32. A
         ' returned value above 32767 throws instead of returning.
         SET_SAMPLE_RATE_IN_HZ = CShort(returnedValue)
@@ -531,12 +499,9 @@ Module Macro_Utilities
         'This is a place holder for the 1 or 0. (1 = on, 0 = off)
         'This is either you save to disk or you do not.
         '------------------------------------------------------------------------
-        Dim returnedValue As Short
-
-        ' This call is also fixed at network 0. The save option shares group -18 with the overflow
-        ' alert, which sits at field 7.
-        returnedValue = iNet_int32(0, 0, 1, 3, -18, 6, 2, saveDataOption)
-        SET_SAVE_DATA = returnedValue
+        ' This call is also fixed at the driver. The save option shares the record options with
+        ' the overflow alert.
+        SET_SAVE_DATA = iNet_int32(netNum_DRIVER, 0, 1, driver_ChanNum_RecordOptions, sgt_RecordOptions, fldNum_RecordOptions_saveData, intention_setValue, saveDataOption)
     End Function
 
 '***********************************************************************************
@@ -546,11 +511,7 @@ Module Macro_Utilities
         '=====================================================================================
         'set up the variable arguments to be passed
         '------------------------------------------------------------------------
-        Dim returnedValue As Short
-
-        ' Writes field 8, the one GET_SWITCHING reads.
-        returnedValue = iNet_int32(netNum, 0, 1, 12, -12, 8, 2, switchingMode)
-        SET_SWITCHING = returnedValue
+        SET_SWITCHING = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Timing, fldNum_Timing_switching, intention_setValue, switchingMode)
     End Function
 
 '***********************************************************************************
@@ -558,12 +519,9 @@ Module Macro_Utilities
     Function SET_TRIGGER_MODE(ByVal netNum As Byte, ByVal triggerMode As Integer) As Short
         'This is used in TEST PARAMETERS and is used to set the trigger mode.
         '------------------------------------------------------------------------
-        Dim returnedValue As Short
-
-        ' Trigger settings sit in group -13 on the same channel 12: field 1 mode, 2 threshold and
-        ' 3 slope. Field 4 is read as the start time by GET_START_TIME_IN_SEC.
-        returnedValue = iNet_int32(netNum, 0, 1, 12, -13, 1, 2, triggerMode)
-        SET_TRIGGER_MODE = returnedValue
+        ' Trigger settings sit in the trigger group of the same channel. Its pre-trigger field is
+        ' read as the start time by GET_START_TIME_IN_SEC.
+        SET_TRIGGER_MODE = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Trigger, fldNum_Trigger_triggerModePop, intention_setValue, triggerMode)
     End Function
 
 '***********************************************************************************
@@ -571,11 +529,7 @@ Module Macro_Utilities
     Function SET_TRIGGER_SLOPE(ByVal netNum As Byte, ByVal triggerSlope As Integer) As Short
         'This is used in TEST PARAMETERS and is used to set the trigger slope.
         '------------------------------------------------------------------------
-        Dim returnedValue As Short
-
-        ' Writes field 3 of group -13. Field 1 holds the mode and field 2 the threshold.
-        returnedValue = iNet_int32(netNum, 0, 1, 12, -13, 3, 2, triggerSlope)
-        SET_TRIGGER_SLOPE = returnedValue
+        SET_TRIGGER_SLOPE = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Trigger, fldNum_Trigger_slopeRisFalPop, intention_setValue, triggerSlope)
     End Function
 
 '***********************************************************************************
@@ -584,12 +538,9 @@ Module Macro_Utilities
          (ByVal netNum As Byte, ByVal fldNum_Src As Short, ByVal srcNum As Integer) As Short
         'This is used in TEST PARAMETERS and is used to set the trigger channel source.
         '------------------------------------------------------------------------
-        Dim returnedValue As Short
-
         ' The field comes from the caller. A fldNum_Src of 1, 2, 3 or 4 lands on the field that
-        ' the trigger mode, threshold, slope or start-time calls use in group -13.
-        returnedValue = iNet_int32(netNum, 0, 1, 12, -13, fldNum_Src, 2, srcNum)
-        SET_TRIGGER_SOURCE = returnedValue
+        ' the trigger mode, threshold, slope or start-time calls use in the trigger group.
+        SET_TRIGGER_SOURCE = iNet_int32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Trigger, fldNum_Src, intention_setValue, srcNum)
     End Function
 
 '***********************************************************************************
@@ -600,7 +551,7 @@ Module Macro_Utilities
         '------------------------------------------------------------------------
         Dim returnedValue As Single
 
-        returnedValue = iNet_flt32(netNum, 0, 1, 12, -13, 2, 2, triggerThresholdEu)
+        returnedValue = iNet_flt32(netNum, deviceNum_CONTROLLER, 1, controller_ChanNum_C12_Digitizer, sgt_Trigger, fldNum_Trigger_thresholdEu, intention_setValue, triggerThresholdEu)
         ' The threshold is sent as a float in engineering units. The reply then goes through
         ' CShort, with the same rounding and overflow rules as the other float setters.
         SET_TRIGGER_THRESHOLD = CShort(returnedValue)
@@ -612,7 +563,7 @@ Module Macro_Utilities
         'Shows message dialogs if any errors are encountered so that the user will
         'be properly informed.
         '------------------------------------------------------------------------
-        SHOW_MESSAGE_DIALOG_UPON_ERROR = iNet_int32(0, 0, 0, 0, 0, 0, 8000, 0)
+        SHOW_MESSAGE_DIALOG_UPON_ERROR = iNet_int32(0, 0, 0, 0, 0, 0, intention_ShowAlertOnError, 0)
     End Function
 
 '***********************************************************************************
@@ -622,7 +573,7 @@ Module Macro_Utilities
         '------------------------------------------------------------------------
         Dim iNET_return As Short
         'Ask the IOS if the channel exists.
-        iNET_return = iNet_int32(netNum, deviceNum, moduleNum, chanNum, 1, 1, 8006, 0)
+        iNET_return = iNet_int32(netNum, deviceNum, moduleNum, chanNum, 1, 1, intention_ThisExists_Channel, 0)
         ' Any nonzero reply, negative included, counts as existing. Only an exact 0 reports
         ' absence. The other THIS_..._EXISTS checks follow the same rule.
         If (iNET_return = 0) Then
@@ -638,7 +589,7 @@ Module Macro_Utilities
         '------------------------------------------------------------------------
         Dim iNET_return As Short
         'Ask the IOS if the device exists.
-        iNET_return = iNet_int32(netNum, deviceNum, 1, 1, 1, 1, 8004, 0)
+        iNET_return = iNet_int32(netNum, deviceNum, 1, 1, 1, 1, intention_ThisExists_Device, 0)
         If (iNET_return = 0) Then
             THIS_DEVICE_EXISTS = 0
         Else
@@ -655,7 +606,7 @@ Module Macro_Utilities
         Dim iNET_return As Short
         'Ask the IOS if the field exists.
         iNET_return = iNet_int32(netNum, deviceNum, moduleNum, chanNum, _
-                                 settingGroupNum, fieldNum, 8008, 0)
+                                 settingGroupNum, fieldNum, intention_ThisExists_Field, 0)
         If (iNET_return = 0) Then
             THIS_FIELD_EXISTS = 0
         Else
@@ -671,7 +622,7 @@ Module Macro_Utilities
         Dim iNET_return As Short
 
         'Ask the IOS if the module exists.
-        iNET_return = iNet_int32(netNum, deviceNum, moduleNum, 1, 1, 1, 8005, 0)
+        iNET_return = iNet_int32(netNum, deviceNum, moduleNum, 1, 1, 1, intention_ThisExists_Module, 0)
         If (iNET_return = 0) Then
             THIS_MODULE_EXISTS = 0
         Else
@@ -687,9 +638,7 @@ Module Macro_Utilities
         Dim iNET_return As Short
 
         'Ask the IOS if the network exists.
-        iNET_return = iNet_int32(netNum, 0, 1, 1, 1, 1, 8003, 0)
-        ' Network existence uses code 8003. Device, module, channel, setting and field existence
-        ' use 8004 to 8008, in that order.
+        iNET_return = iNet_int32(netNum, 0, 1, 1, 1, 1, intention_ThisExists_Network, 0)
         If (iNET_return = 0) Then
             THIS_NETWORK_EXISTS = 0
         Else
@@ -706,7 +655,7 @@ Module Macro_Utilities
 
         'Ask the IOS if the setting exists.
         iNET_return = iNet_int32 _
-        (netNum, deviceNum, moduleNum, chanNum, settingGroupNum, 1, 8007, 0)
+        (netNum, deviceNum, moduleNum, chanNum, settingGroupNum, 1, intention_ThisExists_Setting, 0)
         If (iNET_return = 0) Then
             THIS_SETTING_EXISTS = 0
         Else
@@ -719,7 +668,7 @@ Module Macro_Utilities
     Function UNLOCK_INTERNAL_INET_MEMORY() As Short
         'This unlocks all INET memory to be used by other threads.
         '========================================================================
-        UNLOCK_INTERNAL_INET_MEMORY = iNet_int32(0, 0, 0, 0, 0, 0, 8042, 0)
+        UNLOCK_INTERNAL_INET_MEMORY = iNet_int32(0, 0, 0, 0, 0, 0, intention_unlockInternalMemory, 0)
     End Function
 
 End Module
