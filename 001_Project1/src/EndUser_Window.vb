@@ -423,11 +423,11 @@ SaveLoadError:
 	End Sub
 	
 	Private Sub Load_button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles load_button.Click
-		Call SaveOrLoad_DataAndState(-1, 2, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
+		Call SaveOrLoad_DataAndState(-1, iLoad, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
 	End Sub
 	
 	Private Sub Save_button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Save_button.Click
-		Call SaveOrLoad_DataAndState(-1, 1, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
+		Call SaveOrLoad_DataAndState(-1, iSave, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
 	End Sub
 	
 	Private Sub Setup_Button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Setup_Button.Click

@@ -324,7 +324,7 @@ doneServicing:
         VbDataBuffers_CopyToDLLDvrBuffers()
 
         'now open the instruNet instrument window
-        Open_instruNet_Window_VB(2)
+        Open_instruNet_Window_VB(iNetCM_OpenWindow_Network)
 
         'if the user has selected to copy all the selected channels
         'to the digitize list.
@@ -617,7 +617,7 @@ doneServicing:
             showDialogUponErrorState = SHOW_MESSAGE_DIALOG_UPON_ERROR()
 
             'Now Trigger the instruNET Driver to start a digitization sweep
-            fnVal = PRESS_iNet_BUTTON(1)
+            fnVal = PRESS_iNet_BUTTON(iNetCM_BtnPress_Record_Start)
             If (ErrorHere(fnVal, "StartDigitizeCommand")) Then GoTo cleanExit
 
             IsTheNextDataAccessTheLast_ofEntireDigitization = FALSE
@@ -700,7 +700,7 @@ cleanExit:
         If ErrorHere(returnVar, "DigitizeProcess_Start()") Then GoTo cleanExit
         returnVar = Set_iNet_TIMING_Parameters(CSng(gSampleRate_nextDigi), gPtsPerScan_nextDigi, gNumScans, gContinuousScans, Digitize_Strategy, DISABLE_ALL_OTHER_DIGITIZING_CHANNELS, DISABLE_IN_PROTECTED_PARAMETER_AREA)
         If ErrorHere(returnVar, "Set_iNet_TIMING_Parameters()") Then GoTo cleanExit
-        returnVar = PRESS_iNet_BUTTON(1)
+        returnVar = PRESS_iNet_BUTTON(iNetCM_BtnPress_Record_Start)
         If ErrorHere(returnVar, "StartDigitizeCommand") Then GoTo cleanExit
 
         gTheNextDataAccessIsTheLast_ofEntireDigitization = FALSE
@@ -764,7 +764,7 @@ cleanExit:
 
 
         'Stop the digitization immediately.
-        PRESS_iNet_BUTTON(2)
+        PRESS_iNet_BUTTON(iNetCM_BtnPress_Record_Stop)
 
         'wait for the controller to actually finish digitizing.
         Dim ctr As Integer = 0
@@ -837,9 +837,8 @@ cleanExit:
                 'give the driver DLL the address of the pinned data array
                 .dataArrayY.pinnedAddress = VbFlt32Array_to_Address(.dataArrayY.data, .dataArrayY.gcHandle)
                 .dataArrayY.arrayIsPinned = True
-                ' Field -16 sub 2 takes the buffer address, sub 3 its size, and sub 1 switches
-                ' digitizing on. Address and size are set before the channel is turned on.
-                returnVar = SetField_int32(digiChAddr(bNum).chAddrDLL, -16, 2, .dataArrayY.pinnedAddress)
+                ' The user buffer's address and size are set before its digitizing is turned on.
+                returnVar = SetField_int32(digiChAddr(bNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserBufferAddr, .dataArrayY.pinnedAddress)
                 ' Exit For leaves the channels already handled pinned and switched on. The caller
                 ' must detach, as Digitize_iNet_Data does through cleanExit.
                 If (ErrorHere(returnVar, "SetField_int32(userAddr)")) Then Exit For
@@ -848,11 +847,11 @@ cleanExit:
                 ' 4000. The pinned array must hold at least ptsPerScan points, which holds while
                 ' numBufferPts is ptsPerScan + 2.
                 tempLong = 4 * ptsPerScan
-                returnVar = SetField_int32(digiChAddr(bNum).chAddrDLL, -16, 3, tempLong)
+                returnVar = SetField_int32(digiChAddr(bNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserPtrSizeInBytes, tempLong)
                 If (ErrorHere(returnVar, "SetField_int32(userBuffSize)")) Then Exit For
 
                 'Make the chan digitize "on"
-                returnVar = SetField_int32(digiChAddr(bNum).chAddrDLL, -16, 1, 1)
+                returnVar = SetField_int32(digiChAddr(bNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_DigitizeOnOff, ion_gOnOffPopup_On)
                 If (ErrorHere(returnVar, "SetField_int32(digitizeOnOff)")) Then Exit For
             End With
         Next bNum
@@ -875,18 +874,18 @@ cleanExit:
         If (ErrorHere(returnVar, "ctd2")) Then Exit Sub
 
         For bNum = 0 To gNumDigiCh - 1
-            returnVar = SetField_int32(gDigiChan(bNum).chAddrDLL, -7, 1, 1)
+            returnVar = SetField_int32(gDigiChan(bNum).chAddrDLL, sgt_Display, fldNum_Display_dispOnOff, ion_gOnOffPopup_On)
             If (ErrorHere(returnVar, "ctd3")) Then Exit Sub
         Next bNum
 
-        ' The buffer address and size in field -15 are read only after the timing, channel enable
-        ' and setup steps above.
+        ' The driver buffer's address and size are read only after the timing, channel enable and
+        ' setup steps above.
         Call Macro_Utilities.SET_UP_DIGITIZATION()
 
         For bNum = 0 To gNumDigiCh - 1
 
             'Before we proceed, we check to see if the buffers have enough memory allocated.
-            bufferSize = GetField_int32(gDigiChan(bNum).chAddrDLL, -15, 3, returnVar)
+            bufferSize = GetField_int32(gDigiChan(bNum).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddrSizeInBytes, returnVar)
             If (ErrorHere(returnVar, "ctd6")) Then Exit Sub
 
             numBytesPerBuffer = gDigiChan(bNum).dataArrayY.numValidPts * 4
@@ -896,7 +895,7 @@ cleanExit:
                 Exit Sub
             End If
 
-            targetAddress = GetField_int32(gDigiChan(bNum).chAddrDLL, -15, 2, returnVar)
+            targetAddress = GetField_int32(gDigiChan(bNum).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddr, returnVar)
             If (ErrorHere(returnVar, "ctd7")) Then Exit Sub
 
             If (numBytesPerBuffer > 0) Then
@@ -905,7 +904,7 @@ cleanExit:
 
             iNet_memcopy_flt32_addr(gDigiChan(bNum).dataArrayY.data, targetAddress, numBytesPerBuffer / 4)
             'tell the controller how many new values were loaded into the buffer.
-            returnVar = SetField_int32(gDigiChan(bNum).chAddrDLL, -15, 5, numBytesPerBuffer / 4)
+            returnVar = SetField_int32(gDigiChan(bNum).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_PtNumIn, numBytesPerBuffer / 4)
             If (ErrorHere(returnVar, "ctd8")) Then Exit Sub
 
         Next bNum
@@ -921,10 +920,10 @@ cleanExit:
 
         For cNum_vb = 0 To gNumDigiCh - 1
 
-            bufferPointer = GetField_int32(gDigiChan(cNum_vb).chAddrDLL, -15, 2, returnVar)
+            bufferPointer = GetField_int32(gDigiChan(cNum_vb).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddr, returnVar)
             If (ErrorHere(returnVar, "cfd1")) Then Exit For
 
-            bufferSize = GetField_int32(gDigiChan(cNum_vb).chAddrDLL, -15, 3, returnVar)
+            bufferSize = GetField_int32(gDigiChan(cNum_vb).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddrSizeInBytes, returnVar)
             If (ErrorHere(returnVar, "cfd2")) Then Exit For
             ' Bytes to points, at 4 bytes each.
             ptsTransfered = bufferSize / 4
@@ -938,7 +937,7 @@ cleanExit:
                 iNet_memcopy_addr_flt32(bufferPointer, gDigiChan(cNum_vb).dataArrayY.data, ptsTransfered)
             End If
 
-            returnVar = SetField_int32(gDigiChan(cNum_vb).chAddrDLL, -7, 1, 2)
+            returnVar = SetField_int32(gDigiChan(cNum_vb).chAddrDLL, sgt_Display, fldNum_Display_dispOnOff, ion_gOnOffPopup_Off)
             If (ErrorHere(returnVar, "cfd3")) Then Exit For
         Next cNum_vb
 
@@ -952,16 +951,16 @@ cleanExit:
 
         For cNum = 0 To numDigiCh - 1
 
-            returnVar = SetField_int32(digiChAddr(cNum).chAddrDLL, -7, 1, 1)
+            returnVar = SetField_int32(digiChAddr(cNum).chAddrDLL, sgt_Display, fldNum_Display_dispOnOff, ion_gOnOffPopup_On)
             If (ErrorHere(returnVar, "SetField_int32(dispOnOff)")) Then Exit For
             'Disable the buffers already set
-            returnVar = SetField_int32(digiChAddr(cNum).chAddrDLL, -16, 2, 0)
+            returnVar = SetField_int32(digiChAddr(cNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserBufferAddr, 0)
             If (ErrorHere(returnVar, "SetField_int32(userAddr)")) Then Exit For
 
-            returnVar = SetField_int32(digiChAddr(cNum).chAddrDLL, -16, 3, 0)
+            returnVar = SetField_int32(digiChAddr(cNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserPtrSizeInBytes, 0)
             If (ErrorHere(returnVar, "SetField_int32(userBuffSize)")) Then Exit For
 
-            returnVar = SetField_int32(digiChAddr(cNum).chAddrDLL, -16, 1, 2)
+            returnVar = SetField_int32(digiChAddr(cNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_DigitizeOnOff, ion_gOnOffPopup_Off)
             If (ErrorHere(returnVar, "SetField_int32(userBuffSize)")) Then Exit For
             ' Unpinning works on gDigiChan by index, whatever array was passed as digiChAddr.
             With gDigiChan(cNum)
@@ -1012,12 +1011,12 @@ cleanExit:
                     If (ErrorHere(fnVal, "GET_NUMBER_OF_CHANNELS()")) Then GoTo cleanExit
 
                     For chanStatus = 1 To chanMax
-                        ' Checks that the field exists before reading it. Channels without field
-                        ' -7 sub 1 are skipped, and only those whose value is 1 are added.
-                        chanVar = THIS_FIELD_EXISTS(netStatus, devStatus, modStatus, chanStatus, -7, 1)
+                        ' Checks that the field exists before reading it. Channels without the
+                        ' display on/off field are skipped, and only those switched On are added.
+                        chanVar = THIS_FIELD_EXISTS(netStatus, devStatus, modStatus, chanStatus, sgt_Display, fldNum_Display_dispOnOff)
                         If (chanVar = 1) Then
-                            digiInputVarStatus = iNet_int32(netStatus, devStatus, modStatus, chanStatus, -7, 1, 1, 0)
-                            If (digiInputVarStatus = 1) Then
+                            digiInputVarStatus = iNet_int32(netStatus, devStatus, modStatus, chanStatus, sgt_Display, fldNum_Display_dispOnOff, intention_getValue, 0)
+                            If (digiInputVarStatus = ion_gOnOffPopup_On) Then
 
                                 ' The result is ignored, so a channel that cannot be located is
                                 ' still added by DigitizeList_AddOneItem.
@@ -1054,7 +1053,7 @@ cleanExit:
                         If numFound >= maxNum Then Exit Sub
                         ' channels before the start address are skipped
                         If ((net * 256 + dev) * 256 + modu) * 256 + chan < ((startNet * 256 + startDev) * 256 + startMod) * 256 + startChan Then Continue For
-                        iNet_VB_cString(net, dev, modu, chan, -6, 3, 1, channelName)
+                        iNet_VB_cString(net, dev, modu, chan, sgt_General, fldNum_General_userName, intention_getValue, channelName)
                         If channelName.StartsWith("Vin") Then
                             LoadChannelAddress(chAddrList(numFound), net, dev, modu, chan)
                             numFound += 1
@@ -1074,7 +1073,7 @@ cleanExit:
         returnVar = DisableAllChannelsForDigitizing()
         If (ErrorHere(returnVar, "dpmasr0")) Then GoTo sampleRateError
         For cNum = 0 To gNumDigiCh - 1
-            returnVar = SetField_int32(gDigiChan(cNum).chAddrDLL, -7, 1, 1)
+            returnVar = SetField_int32(gDigiChan(cNum).chAddrDLL, sgt_Display, fldNum_Display_dispOnOff, ion_gOnOffPopup_On)
             If (ErrorHere(returnVar, "dpmasr1")) Then GoTo sampleRateError
         Next cNum
 

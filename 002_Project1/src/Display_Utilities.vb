@@ -1533,7 +1533,7 @@ Part1:
     End Sub
 
     Public Sub METHOD_ChanOpt_Button_Click()
-        Open_instruNet_Window_VB(2)
+        Open_instruNet_Window_VB(iNetCM_OpenWindow_Network)
     End Sub
 
     Public Sub METHOD_hPos_scroll_KeyDown(ByRef Index As Short, ByRef KeyCode As Short, ByRef Shift As Short)

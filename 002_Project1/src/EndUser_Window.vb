@@ -73,10 +73,10 @@ Friend Class EndUser_Window
     End Sub
     Private Sub Load_button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles load_button.Click
         ' A second argument of 2 loads; the Save button passes 1.
-        Call SaveOrLoad_DataAndState(-1, 2, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
+        Call SaveOrLoad_DataAndState(-1, iLoad, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
     End Sub
     Private Sub Save_button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Save_button.Click
-        Call SaveOrLoad_DataAndState(-1, 1, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
+        Call SaveOrLoad_DataAndState(-1, iSave, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
     End Sub
     Private Sub Setup_Button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Setup_Button.Click
         instruNet_Setup_Dialog.DefInstance.ShowDialog()

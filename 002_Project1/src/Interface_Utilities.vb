@@ -100,7 +100,7 @@ Module Interface_Utilities
     Public Function iNetError_TO_OSErr(ByVal iNetErr As Integer) As Integer
         On Error GoTo iNetErrFunction_Error
         ' This adds 16000: -16010 gives -10 and -15990 gives 10.
-        iNetError_TO_OSErr = iNetErr - (-16000)
+        iNetError_TO_OSErr = iNetErr - iNetErr_OsBase
         Exit Function
 iNetErrFunction_Error:
         MsgBox("Problems in iNetErr function")
@@ -135,15 +135,15 @@ ionWiringFunction_Error:
     End Function
 
     Public Function iNet_VB_GetFieldcStr(ByRef chAddr As chAddr, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByRef arg_VB_string As String) As Short
-        ' Intention 1 reads: iNet_VB_cString copies the driver text back into arg_VB_string after
+        ' intention_getValue reads: iNet_VB_cString copies the driver text back into arg_VB_string after
         ' the call.
-        iNet_VB_GetFieldcStr = iNet_VB_cString(chAddr.netNum, chAddr.deviceNum, chAddr.moduleNum, chAddr.chanNum, settingGroupNumOrType, fieldNum, 1, arg_VB_string)
+        iNet_VB_GetFieldcStr = iNet_VB_cString(chAddr.netNum, chAddr.deviceNum, chAddr.moduleNum, chAddr.chanNum, settingGroupNumOrType, fieldNum, intention_getValue, arg_VB_string)
     End Function
 
     Public Function iNet_VB_SetFieldcStr(ByRef chAddr As chAddr, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByRef arg_VB_string As String) As Short
-        ' Intention 2 writes: arg_VB_string is copied into the C buffer before the call and is not
+        ' intention_setValue writes: arg_VB_string is copied into the C buffer before the call and is not
         ' changed.
-        iNet_VB_SetFieldcStr = iNet_VB_cString(chAddr.netNum, chAddr.deviceNum, chAddr.moduleNum, chAddr.chanNum, settingGroupNumOrType, fieldNum, 2, arg_VB_string)
+        iNet_VB_SetFieldcStr = iNet_VB_cString(chAddr.netNum, chAddr.deviceNum, chAddr.moduleNum, chAddr.chanNum, settingGroupNumOrType, fieldNum, intention_setValue, arg_VB_string)
     End Function
 
     ''' <summary>
@@ -183,7 +183,7 @@ ionWiringFunction_Error:
         ' and the driver treat it as single-byte ANSI text ending in a zero byte.
         Dim cString(260) As Char
         ' if we are setting, copy the Visual Basic String into the c-Style string
-        If intention = 2 Then
+        If intention = intention_setValue Then
             Copy_VbStr_TO_cStr(VB_string, cString)
         End If
         Dim cStr_addr As Integer
@@ -194,7 +194,7 @@ ionWiringFunction_Error:
         ' Freed before the copy-back, which pins the array again on its own.
         cStr_gch.Free()
         ' otherwise copy the c-Style string back into the Visual Basic String
-        If intention <> 2 Then
+        If intention <> intention_setValue Then
             Copy_cStr_TO_VbStr(cString, VB_string)
         End If
     End Function
@@ -424,10 +424,10 @@ ionWiringFunction_Error:
         ' let the driver save or load the network state first
         If isSave Then
             Digitize_Utilities.VbDataBuffers_CopyToDLLDvrBuffers()
-            SetFieldValue_iNet(0, 0, 1, 3, -19, 5, 4)
+            SetFieldValue_iNet(netNum_DRIVER, 0, 1, driver_ChanNum_RecordOptions, sgt_MasterDirectory, fldNum_Directory_FileType, ft_BinaryMerge)
             ' This runs after the VB data buffers are copied into the driver buffers, so the
             ' driver holds the current data when it runs.
-            iNetError = PRESS_iNet_BUTTON(4)
+            iNetError = PRESS_iNet_BUTTON(iNetCM_BtnPress_Record_Save)
             If ErrorHere(iNetError, "ss21") Then
                 Exit Sub
             End If
@@ -438,14 +438,14 @@ ionWiringFunction_Error:
         Else
             ' The digitize section later copies the driver buffers into the VB buffers, so this
             ' driver step has to run before the file is read.
-            iNetError = PRESS_iNet_BUTTON(3)
+            iNetError = PRESS_iNet_BUTTON(iNetCM_BtnPress_Record_Open)
             If ErrorHere(iNetError, "ss23") Then
                 Exit Sub
             End If
         End If
 
         ' get the folder of the data file
-        iNet_VB_cString(0, 0, 1, 3, -19, 1, 1, data_Filepath)
+        iNet_VB_cString(netNum_DRIVER, 0, 1, driver_ChanNum_RecordOptions, sgt_MasterDirectory, fldNum_Directory_PathName, intention_getValue, data_Filepath)
 
         ' FreeFile gives a file number not in use. The file is always Internal.iNt in the folder
         ' the driver reports, and a save overwrites it.

@@ -98,7 +98,7 @@ Friend Class instruNet_Setup_Dialog
 
     Private Sub TriggerSetup_Button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TriggerSetup_Button.Click
 
-        Call Interface_Utilities.Open_instruNet_Window_VB(10)
+        Call Interface_Utilities.Open_instruNet_Window_VB(iNetCM_OpenWindow_RecTrigger)
 
     End Sub
 End Class

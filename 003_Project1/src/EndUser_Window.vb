@@ -307,12 +307,12 @@ Friend Class EndUser_Window
     Private Sub Load_button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles load_button.Click
         ' Save passes 1 and Load passes 2 in the second argument; the other arguments are
         ' identical in both calls.
-        SaveOrLoad_DataAndState(-1, 2, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
+        SaveOrLoad_DataAndState(-1, iLoad, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
     End Sub
 
     Private Sub Save_button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Save_button.Click
         ' Differs from the Load call only in the second argument.
-        SaveOrLoad_DataAndState(-1, 1, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
+        SaveOrLoad_DataAndState(-1, iSave, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
     End Sub
 
     Private Sub Setup_Button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Setup_Button.Click
