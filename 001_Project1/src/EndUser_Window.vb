@@ -28,7 +28,7 @@ Friend Class EndUser_Window
 	
 	Sub EndUser_StartProgram()
 		' This must run before any other instruNet call below.
-		Call Initialize_instruNet_MAIN(Me, DefInstance, 1)
+		Call Initialize_instruNet_MAIN(Me, DefInstance, wJumpIntoDemoModeIfNoDeviceExists)
 
         Call Setup_TextBox(Notes)
 
@@ -83,10 +83,10 @@ Friend Class EndUser_Window
 		End If
 		
 		' The first two voltage channels found are added in this order.
-		If DigitizeList_AddOneItem_ChAddrP(ptrChAddr_err2(0), 1, -1) = 0 Then
+		If DigitizeList_AddOneItem_ChAddrP(ptrChAddr_err2(0), jNoMassage, -1) = 0 Then
 			Call EndProgram_iNet("")
 		End If
-		If DigitizeList_AddOneItem_ChAddrP(ptrChAddr_err2(1), 1, -1) = 0 Then
+		If DigitizeList_AddOneItem_ChAddrP(ptrChAddr_err2(1), jNoMassage, -1) = 0 Then
 			Call EndProgram_iNet("")
 		End If
 		
@@ -96,27 +96,27 @@ Friend Class EndUser_Window
 		' END Setup DigitizeList
 		
 		' START Setup TIME Waveforms Box
-		Call Add_One_DisplayBox_To_Window(_Box_0, hPos_scroll(0), vPos_scroll(0), DefInstance, "Time Waveforms", 1, gEndUser_GRAPHICS)
+		Call Add_One_DisplayBox_To_Window(_Box_0, hPos_scroll(0), vPos_scroll(0), DefInstance, "Time Waveforms", hAutoAddNone, gEndUser_GRAPHICS)
 		' Box numbers follow the order boxes are added after the reset: 0 time, 1 FFT, 2 XY, which
 		' EndUser_SegmentProcessor hard-codes.
 		Call Add_One_Marker_To_OneBox(0)
-		Call Add_DigitizeChannels_To_OneBox(0, 0, 1, 1, gEndUser_GRAPHICS)
+		Call Add_DigitizeChannels_To_OneBox(0, 0, 1, kYindexDisplay, gEndUser_GRAPHICS)
 		' END Setup TIME Waveforms Box
 		
 		' START Setup FFT Waveforms Box
-		Call Add_One_DisplayBox_To_Window(_Box_1, hPos_scroll(1), vPos_scroll(1), DefInstance, "Frequency Waveforms", 1, gEndUser_GRAPHICS)
+		Call Add_One_DisplayBox_To_Window(_Box_1, hPos_scroll(1), vPos_scroll(1), DefInstance, "Frequency Waveforms", hAutoAddNone, gEndUser_GRAPHICS)
 		Call Add_One_Marker_To_OneBox(1)
 		' Example: 10000 points gives Int(log2 10000) = 13, so 2^13 = 8192 points reach the FFT
 		' and half of them, 4096, are frequency points.
 		numPts_Chop_Pow2 = Int(Math.Log(gPtsPerScan_nextDigi) / Math.Log(2))
 		numPts_Chop = (2 ^ numPts_Chop_Pow2) / 2
 		numDecade = numPts_Chop / (gSampleRate_nextDigi / 2)
-		Call Add_NonDigitizeDisplay_To_OneBox(1, 1, numPts_Chop, gPtsPerScan_nextDigi, numDecade, "fft", gEndUser_GRAPHICS)
+		Call Add_NonDigitizeDisplay_To_OneBox(1, kYindexDisplay, numPts_Chop, gPtsPerScan_nextDigi, numDecade, "fft", gEndUser_GRAPHICS)
 		' END Setup FFT Waveforms Box
 		
 		' START Setup XY Waveforms Box
-		Call Add_One_DisplayBox_To_Window(_Box_2, hPos_scroll(2), vPos_scroll(2), DefInstance, "XY Display", 1, gEndUser_GRAPHICS)
-		Call Add_NonDigitizeDisplay_To_OneBox(2, 2, gPtsPerScan_nextDigi, gPtsPerScan_nextDigi, gSampleRate_nextDigi, "xy", gEndUser_GRAPHICS)
+		Call Add_One_DisplayBox_To_Window(_Box_2, hPos_scroll(2), vPos_scroll(2), DefInstance, "XY Display", hAutoAddNone, gEndUser_GRAPHICS)
+		Call Add_NonDigitizeDisplay_To_OneBox(2, kXYDisplay, gPtsPerScan_nextDigi, gPtsPerScan_nextDigi, gSampleRate_nextDigi, "xy", gEndUser_GRAPHICS)
 		' END Setup XY Waveforms Box
 		
 		' START Redraw All Boxes
@@ -271,7 +271,7 @@ Friend Class EndUser_Window
 		Call Print_to_TextBox(" Number of Data Points = " & Str(gPtsPerScan_currentData))
 		
 		For i = 0 To gNumDigiCh - 1
-			Call iNet_VB_GetFieldcStr(gDigiChan(i), -6, 3, temp_string)
+			Call iNet_VB_GetFieldcStr(gDigiChan(i), sgt_General, fldNum_General_userName, temp_string)
 			new_string = "" 'Create a New_String
 			new_string = " Channel#" & Str(i) & ", " & temp_string
 			new_string = new_string & ", Max = " & NumToStr(gAnalysis_Max(i))

@@ -334,9 +334,9 @@ doneServicing:
             DigitizeList_CopyFromDriverDLL(jNoMassage, gRun_EndUser_SegmentProcessor)
 
             For myBoxNum As Integer = 0 To gNumBoxes - 1
-                ' Boxes whose autoAddPolicy is anything but 1 get the new channels added and are
-                ' redrawn.
-                If gBox(myBoxNum).autoAddPolicy <> 1 Then
+                ' Boxes whose autoAddPolicy is anything but hAutoAddNone get the new channels added
+                ' and are redrawn.
+                If gBox(myBoxNum).autoAddPolicy <> hAutoAddNone Then
                     AutoAddChannelsToThisDisplayBox(myBoxNum, gEndUser_GRAPHICS)
                     Redraw_OneBox(myBoxNum, gEndUser_GRAPHICS)
                 End If

@@ -10,7 +10,7 @@ Friend Class EndUser_Window
         ' Determine what objects on the screen are part of the instrument.
         '   Everything passed here will be automatically resized when the user
         '   resizes the VB window.
-        Interface_Utilities.Initialize_instruNet_MAIN(Me, EndUser_Window.DefInstance, 1)
+        Interface_Utilities.Initialize_instruNet_MAIN(Me, EndUser_Window.DefInstance, wJumpIntoDemoModeIfNoDeviceExists)
 
         ' One scan of 10000 points at 1000 samples per second is 10 seconds of data.
         gNumScans = 1
@@ -36,7 +36,7 @@ Friend Class EndUser_Window
         Call DigitizeProcess_SetControlItems(StartStopButton)
 
         ' The box must be added before marker 0 and the redraw refer to it.
-        Add_One_DisplayBox_To_Window(_Box_0, hPos_scroll(0), vPos_scroll(0), EndUser_Window.DefInstance, "Time Waveforms", 2, gEndUser_GRAPHICS)
+        Add_One_DisplayBox_To_Window(_Box_0, hPos_scroll(0), vPos_scroll(0), EndUser_Window.DefInstance, "Time Waveforms", hAutoAddTimeWaves, gEndUser_GRAPHICS)
         Call Add_One_Marker_To_OneBox(0)
         Redraw_AllBoxes(gEndUser_GRAPHICS)
 
@@ -72,7 +72,6 @@ Friend Class EndUser_Window
         METHOD_StartStopButton_Click()
     End Sub
     Private Sub Load_button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles load_button.Click
-        ' A second argument of 2 loads; the Save button passes 1.
         Call SaveOrLoad_DataAndState(-1, iLoad, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
     End Sub
     Private Sub Save_button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Save_button.Click

@@ -793,7 +793,7 @@ ionWiringFunction_Error:
                             ' none.
                             windowType = i
                             ' we need to add another plot instance
-                            Add_DigitizeChannels_To_OneBox(boxIndex, windowType, windowType, 1, g_form)
+                            Add_DigitizeChannels_To_OneBox(boxIndex, windowType, windowType, kYindexDisplay, g_form)
                             ' If the box still has no display at index i, EndProgram_iNet ends the
                             ' process and the load never returns.
                             If i >= gBox(boxIndex).numDisp Then
@@ -852,7 +852,7 @@ ionWiringFunction_Error:
         '   want to do traditional Reset and Redraw
         If (Not isSave And doDisplayInfo) Then
             ' Runs only for a load with display info, so the loaded display settings are shown.
-            Reset_Controls_AllBoxes(44, g_form)
+            Reset_Controls_AllBoxes(reset_hScaleToInternalValues Or reset_ptsPerHscale Or reset_vScaleToInternalValues, g_form)
             Redraw_AllBoxes(g_form)
         End If
 

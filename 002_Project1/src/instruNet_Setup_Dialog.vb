@@ -78,15 +78,15 @@ Friend Class instruNet_Setup_Dialog
         '--- Add all the CHs to all BOXes again! ---
         Dim ibox As Int16
         For ibox = 0 To Display_Utilities.gNumBoxes - 1
-            ' Boxes with autoAddPolicy 1 keep their channels unchanged.
-            If Display_Utilities.gBox(ibox).autoAddPolicy <> 1 Then
+            ' Boxes with autoAddPolicy hAutoAddNone keep their channels unchanged.
+            If Display_Utilities.gBox(ibox).autoAddPolicy <> hAutoAddNone Then
                 Call Display_Utilities.AutoAddChannelsToThisDisplayBox(ibox, Display_Utilities.gEndUser_GRAPHICS)
             End If
         Next
 
         '--- Redraw Screen & Controlpanel ---
         Dim DesiredControls As Int16
-        DesiredControls = 11
+        DesiredControls = reset_hPosition_toZero Or reset_hScale_toOneScanWideDisplays Or reset_ptsPerHscale
         Call Display_Utilities.Reset_Controls_AllBoxes(DesiredControls, Display_Utilities.gEndUser_GRAPHICS)
         Call Display_Utilities.Redraw_AllBoxes(Display_Utilities.gEndUser_GRAPHICS)
 

@@ -101,7 +101,7 @@ Friend Class EndUser_Window
 
         'THE ONE LITTLE SUBROUTINE YOU HAVE TO CALL AT THE VERY BEGINNING of EndUser_StartProgram
         '-----------------------------------------------------------------------
-        Initialize_instruNet_MAIN(Me, DefInstance, 1)
+        Initialize_instruNet_MAIN(Me, DefInstance, wJumpIntoDemoModeIfNoDeviceExists)
 
         'THIS IS USER CODE
         '********************** USER CODE GOES BELOW ************************************
@@ -198,7 +198,7 @@ Friend Class EndUser_Window
         'Add_One_DisplayBox_to_Window sets up all of the required information
         ' for showing the time waveforms.
         '-------------------------------------------------------------------------------------------
-        Display_Utilities.Add_One_DisplayBox_To_Window(_Box_0, hPos_scroll(0), vPos_scroll(0), DefInstance, "Time Waveforms", 2, gEndUser_GRAPHICS)
+        Display_Utilities.Add_One_DisplayBox_To_Window(_Box_0, hPos_scroll(0), vPos_scroll(0), DefInstance, "Time Waveforms", hAutoAddTimeWaves, gEndUser_GRAPHICS)
 
         'Add one reference marker to the X-Y plot of displayBox 0
         Add_One_Marker_To_OneBox(0)
@@ -305,7 +305,7 @@ Friend Class EndUser_Window
     End Sub
 
     Private Sub Load_button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles load_button.Click
-        ' Save passes 1 and Load passes 2 in the second argument; the other arguments are
+        ' Save passes iSave and Load iLoad in the second argument; the other arguments are
         ' identical in both calls.
         SaveOrLoad_DataAndState(-1, iLoad, -1, -1, -1, -1, -1, gEndUser_GRAPHICS)
     End Sub
