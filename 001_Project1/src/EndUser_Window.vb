@@ -56,8 +56,8 @@ Friend Class EndUser_Window
 	Sub Setup_All_Displays_From_Scratch()
 		Dim numPts_Chop As Integer
 		Dim numPts_Chop_Pow2 As Integer
-		Dim numChannels_err2 As Short
-		Dim ptrChAddr_err2() As chAddrP
+		Dim numChannels As Short
+		Dim ptrChAddr() As chAddrP
 		Dim numDecade As Double
 		
 		' Setup re-runs this routine, so boxes and the digitize list are reset to avoid adding
@@ -74,19 +74,19 @@ Friend Class EndUser_Window
 			' routine first.
 			Call EndProgram_iNet("gMaxNumOfDigiChannels had not been sent in vb init routine.")
 		End If
-		ReDim ptrChAddr_err2(gMaxNumOfDigiChannels)
+		ReDim ptrChAddr(gMaxNumOfDigiChannels)
 		
-		Call Get_List_of_Voltage_Input_Channels__VB(ptrChAddr_err2, gZeroStart_ChAddr, 0, gMaxNumOfDigiChannels, -1, 0, -1, 0, 0, 0, numChannels_err2)
+		Call Get_List_of_Voltage_Input_Channels__VB(ptrChAddr, gZeroStart_ChAddr, 0, gMaxNumOfDigiChannels, -1, 0, -1, 0, 0, 0, numChannels)
 		
-		If numChannels_err2 < 2 Then
+		If numChannels < 2 Then
 			Call EndProgram_iNet("we could not locate at least TWO high speed Vin+ channels")
 		End If
 		
 		' The first two voltage channels found are added in this order.
-		If DigitizeList_AddOneItem_ChAddrP(ptrChAddr_err2(0), jNoMassage, -1) = 0 Then
+		If DigitizeList_AddOneItem_ChAddrP(ptrChAddr(0), jNoMassage, -1) = 0 Then
 			Call EndProgram_iNet("")
 		End If
-		If DigitizeList_AddOneItem_ChAddrP(ptrChAddr_err2(1), jNoMassage, -1) = 0 Then
+		If DigitizeList_AddOneItem_ChAddrP(ptrChAddr(1), jNoMassage, -1) = 0 Then
 			Call EndProgram_iNet("")
 		End If
 		
@@ -131,7 +131,7 @@ Friend Class EndUser_Window
 		Dim dispNum As Integer
 		Dim dispNum_power2_base0 As Integer
 		Dim dispNum_numValidPts As Long
-		Dim numFreqPts_err As Integer
+		Dim numFreqPts As Integer
 		
 		numPtsInSegment = 1 + segmentEnd_ptNum - segmentStart_ptNum
 		' An empty or reversed segment draws nothing.
@@ -166,7 +166,7 @@ Friend Class EndUser_Window
 						.dataArrayY.data(i) = gDigiChan(cNum).dataArrayY.data(i)
 					Next 
 					
-					Call FFT_DataArray(gBox(boxNum).disp(dispNum).dataArrayY, dispNum_power2_base0, numFreqPts_err, gSampleRate_currentData)
+					Call FFT_DataArray(gBox(boxNum).disp(dispNum).dataArrayY, dispNum_power2_base0, numFreqPts, gSampleRate_currentData)
 					Call hScale_SetPtsPerHscale_OneDisp(boxNum, dispNum, .dataArrayY.ptsPerXunit)
 					Call Plot_Clear_OneDisp(boxNum, dispNum, gEndUser_GRAPHICS)
 					Call Grid_Draw_OneDisp(boxNum, dispNum, gBox(boxNum), gBox(boxNum).disp(dispNum), gEndUser_GRAPHICS)
@@ -295,9 +295,9 @@ Friend Class EndUser_Window
 		
 		Dim i As Integer
 		
-		Dim str1 As String
-		Dim num2 As Double
-		Dim num1, numEnd As Integer
+		Dim recordName As String
+		Dim recordValue As Double
+		Dim chIndex, numExtraLines As Integer
 		
 		ErrorToString = ""
 		ErrNum = 0
@@ -339,40 +339,40 @@ Friend Class EndUser_Window
 		Else
 			
 			Do 
-				Input(FileNum, num1)
-				Input(FileNum, str1)
-				Input(FileNum, num2)
+				Input(FileNum, chIndex)
+				Input(FileNum, recordName)
+				Input(FileNum, recordValue)
 				
 				' A record whose index is outside the current channels counts as unrecognized,
 				' unless it is the end record.
-				If num1 < 0 Or num1 >= gNumDigiCh Then
-					numEnd = numEnd + 1
-					If StrComp(str1, "EndUser_End") = 0 Then GoTo Done_Loading_NowFreeMemory
+				If chIndex < 0 Or chIndex >= gNumDigiCh Then
+					numExtraLines = numExtraLines + 1
+					If StrComp(recordName, "EndUser_End") = 0 Then GoTo Done_Loading_NowFreeMemory
 				Else
-					If StrComp(str1, "EndUser_Start") = 0 Then
+					If StrComp(recordName, "EndUser_Start") = 0 Then
 						' Grows the arrays to the channel count stored in the file and keeps the
 						' values already held.
-						ReDim Preserve gAnalysis_Min(num2)
-						ReDim Preserve gAnalysis_Max(num2)
-						ReDim Preserve gAnalysis_Min_PtNum(num2)
-						ReDim Preserve gAnalysis_Max_PtNum(num2)
+						ReDim Preserve gAnalysis_Min(recordValue)
+						ReDim Preserve gAnalysis_Max(recordValue)
+						ReDim Preserve gAnalysis_Min_PtNum(recordValue)
+						ReDim Preserve gAnalysis_Max_PtNum(recordValue)
 					End If
 					
-					If StrComp(str1, "EndUser_End") = 0 Then GoTo Done_Loading_NowFreeMemory
+					If StrComp(recordName, "EndUser_End") = 0 Then GoTo Done_Loading_NowFreeMemory
 					
-					If StrComp(str1, "EndUser_Start") = 0 Then
+					If StrComp(recordName, "EndUser_Start") = 0 Then
 						' The start record carries nothing more to store.
-						num2 = num2 * 1
-					ElseIf StrComp(str1, "gAnalysis_Min") = 0 Then 
-						gAnalysis_Min(num1) = num2
-					ElseIf StrComp(str1, "gAnalysis_Max") = 0 Then 
-						gAnalysis_Max(num1) = num2
-					ElseIf StrComp(str1, "gAnalysis_Min_PtNum") = 0 Then 
-						gAnalysis_Min_PtNum(num1) = num2
-					ElseIf StrComp(str1, "gAnalysis_Max_PtNum") = 0 Then 
-						gAnalysis_Max_PtNum(num1) = num2
+						recordValue = recordValue * 1
+					ElseIf StrComp(recordName, "gAnalysis_Min") = 0 Then 
+						gAnalysis_Min(chIndex) = recordValue
+					ElseIf StrComp(recordName, "gAnalysis_Max") = 0 Then 
+						gAnalysis_Max(chIndex) = recordValue
+					ElseIf StrComp(recordName, "gAnalysis_Min_PtNum") = 0 Then 
+						gAnalysis_Min_PtNum(chIndex) = recordValue
+					ElseIf StrComp(recordName, "gAnalysis_Max_PtNum") = 0 Then 
+						gAnalysis_Max_PtNum(chIndex) = recordValue
 					Else
-						numEnd = numEnd + 1
+						numExtraLines = numExtraLines + 1
 					End If
 				End If
 				
@@ -387,9 +387,9 @@ Done_Loading_NowFreeMemory:
 		FileClose(FileNum)
 		If ErrNum <> 0 Then Exit Sub
 		
-		' numEnd counts the records that were skipped.
-		If numEnd > 0 Then
-			MsgBox("We hit " & Str(numEnd) & " lines of unrecognized End User data.")
+		' numExtraLines counts the records that were skipped.
+		If numExtraLines > 0 Then
+			MsgBox("We hit " & Str(numExtraLines) & " lines of unrecognized End User data.")
 		End If
 		
 		Exit Sub

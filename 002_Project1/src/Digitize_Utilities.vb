@@ -107,14 +107,14 @@ Module Digitize_Utilities
     Public Sub VbDataBuffers_LoadWithSineWaves()
         'This subroutine is used to load the Vb data arrays with a sinusoidal function.
         Dim twoPi As Double = 2 * Math.PI
-        For myBnum As Integer = 0 To gNumDigiCh - 1
+        For cNum As Integer = 0 To gNumDigiCh - 1
             For myPtNum As Integer = 0 To gPtsPerScan_nextDigi - 1
                 ' Channel n gets a sine with a period of 60 / n points: 60 for channel 1, 30 for
                 ' channel 2. For channel 0, 60 / 0 is infinity under floating division, so every
                 ' point is sin(0) = 0.
-                gDigiChan(myBnum).dataArrayY.data(myPtNum) = Math.Sin(myPtNum * twoPi / (60 / myBnum))
+                gDigiChan(cNum).dataArrayY.data(myPtNum) = Math.Sin(myPtNum * twoPi / (60 / cNum))
             Next myPtNum
-        Next myBnum
+        Next cNum
     End Sub
 
 
@@ -128,7 +128,7 @@ Module Digitize_Utilities
         'to the Service Process code body. Windows is not designed for real time response.
 
         Dim A_Error_Occurred As Integer = 0
-        Dim i_Bnum, ii_Dnum As Integer
+        Dim bNum, dNum As Integer
         ' These are never assigned, so 0 is passed to FFT_DataArray and to the segment hook.
         Dim fftOption As Integer, segmentOption As Integer
 
@@ -174,13 +174,13 @@ Module Digitize_Utilities
                     ' access reaches the end of a scan.
                     If (gProcessSegmentsInsteadOfScans = True Or gTheNextDataAccessWillPullToTheEndOfAScan <> 0) Then
 
-                        For gD_NumVb As Integer = 0 To gNumDigiCh - 1
+                        For cNum As Integer = 0 To gNumDigiCh - 1
 
                             ' Cleared before each channel's access. Its value after the call
                             ' decides whether the pinned-address check runs, with False comparing
                             ' as 0.
                             gUseDriverRamBuffer = 0
-                            A_Error_Occurred = Access_Digitized_Data_In_Ram_Buffer(gDigiChan(gD_NumVb).chAddrDLL, gUseDriverRamBuffer, gBufferStartAddrP, gPointToPullindex_base1, gNumPointsToPull, gScanNumberToPull_base1)
+                            A_Error_Occurred = Access_Digitized_Data_In_Ram_Buffer(gDigiChan(cNum).chAddrDLL, gUseDriverRamBuffer, gBufferStartAddrP, gPointToPullindex_base1, gNumPointsToPull, gScanNumberToPull_base1)
                             If (ErrorHere(CShort(A_Error_Occurred), "AccessDigitizeData()")) Then
                                 GoTo stopDigitizing
                             End If
@@ -191,7 +191,7 @@ Module Digitize_Utilities
                                 ' address it reports must equal the one handed over in
                                 ' VbDataBuffers_AttachToDLLUserBuffers. A mismatch means the
                                 ' samples did not land in this array, and the run is stopped.
-                                If gDigiChan(gD_NumVb).dataArrayY.pinnedAddress <> gBufferStartAddrP Then
+                                If gDigiChan(cNum).dataArrayY.pinnedAddress <> gBufferStartAddrP Then
                                     MsgBox("Hey, we have an error at Access_Digitized_Data_In_Ram_Buffer(). Did the VB array move after we gave it's address to the instruNet driver?")
                                     GoTo stopDigitizing
                                 End If
@@ -209,40 +209,40 @@ Module Digitize_Utilities
 
                             ' numValidPts runs from point 0 to the segment end, so points pulled
                             ' by earlier segments of the same scan stay counted as valid.
-                            gDigiChan(gD_NumVb).dataArrayY.numValidPts = gSegmentEnd_ptNum + 1
+                            gDigiChan(cNum).dataArrayY.numValidPts = gSegmentEnd_ptNum + 1
 
-                            i_Bnum = gDigiChan(gD_NumVb).bNum
-                            ii_Dnum = gDigiChan(gD_NumVb).dNum
+                            bNum = gDigiChan(cNum).bNum
+                            dNum = gDigiChan(cNum).dNum
 
 
                             ' CBool assigned to a Short gives -1 for True and 0 for False, which
                             ' is why the display tests below compare with -1. A channel is drawn
                             ' only once it has a box and a display, because
                             ' DigitizeList_AddOneItem starts bNum and dNum at -1.
-                            Dim doDisplayCode As Short = CBool(i_Bnum >= 0 And ii_Dnum >= 0)
+                            Dim doDisplayCode As Short = CBool(bNum >= 0 And dNum >= 0)
 
-                            If (Not gTheNextDataAccessWillPullToTheEndOfAScan = 0) And (gDigiChan(gD_NumVb).massageType = jFFTMassage) Then
+                            If (Not gTheNextDataAccessWillPullToTheEndOfAScan = 0) And (gDigiChan(cNum).massageType = jFFTMassage) Then
 
                                 'FFT the largest power of two points of the segment
                                 Dim fftExponent As Integer = Int(Math.Log(gSegmentEnd_ptNum + 1) / Math.Log(2))
-                                FFT_DataArray(gDigiChan(gD_NumVb).dataArrayY, fftExponent, fftOption, gSampleRate_currentData)
+                                FFT_DataArray(gDigiChan(cNum).dataArrayY, fftExponent, fftOption, gSampleRate_currentData)
 
                             End If
 
                             'If user has declared this channel as override channel and they have selected to call the EndUser_SegmentProcessor, we do that now.
-                            If (gDigiChan(gD_NumVb).runEndUser_SegmentProcessor And gRun_EndUser_SegmentProcessor) Then
-                                gEndUser_CLASS.EndUser_SegmentProcessor(gD_NumVb, gSegmentStart_ptNum, gSegmentEnd_ptNum, segmentOption)
+                            If (gDigiChan(cNum).runEndUser_SegmentProcessor And gRun_EndUser_SegmentProcessor) Then
+                                gEndUser_CLASS.EndUser_SegmentProcessor(cNum, gSegmentStart_ptNum, gSegmentEnd_ptNum, segmentOption)
                             End If
 
                             If doDisplayCode = -1 Then
                                 'if we should, erase the old data from the screen before we put new data on it
 
-                                If (gBox(i_Bnum).disp(ii_Dnum).clrBeforePlot = -1) Then
+                                If (gBox(bNum).disp(dNum).clrBeforePlot = -1) Then
 
-                                    Plot_Clear_OneDisp(i_Bnum, ii_Dnum, gEndUser_GRAPHICS)
+                                    Plot_Clear_OneDisp(bNum, dNum, gEndUser_GRAPHICS)
 
                                     'After we clear the display, reput up the grid lines and graph titles
-                                    Grid_Draw_OneDisp(i_Bnum, ii_Dnum, gBox(i_Bnum), gBox(i_Bnum).disp(ii_Dnum), gEndUser_GRAPHICS)
+                                    Grid_Draw_OneDisp(bNum, dNum, gBox(bNum), gBox(bNum).disp(dNum), gEndUser_GRAPHICS)
                                 End If
 
 
@@ -250,22 +250,22 @@ Module Digitize_Utilities
                                 ' new scan starts on a cleared display. In continuous mode, and on
                                 ' the last access, nothing is erased before plotting.
                                 If (gTheNextDataAccessWillPullToTheEndOfAScan <> 0) And (gContinuousScans = 0) And (gTheNextDataAccessIsTheLast_ofEntireDigitization = 0) Then
-                                    gBox(i_Bnum).disp(ii_Dnum).clrBeforePlot = -1 ' erase before plotting each scan
+                                    gBox(bNum).disp(dNum).clrBeforePlot = -1 ' erase before plotting each scan
                                 Else
-                                    gBox(i_Bnum).disp(ii_Dnum).clrBeforePlot = 0
+                                    gBox(bNum).disp(dNum).clrBeforePlot = 0
                                 End If
                             End If
 
                             If (doDisplayCode = -1) Then
                                 ' In segment mode only the new segment is drawn. FFT channels are
                                 ' skipped there and drawn whole once the scan end is reached.
-                                If gProcessSegmentsInsteadOfScans And (gDigiChan(gD_NumVb).massageType <> jFFTMassage) Then
-                                    Plot_Segment_OneDisp(i_Bnum, ii_Dnum, gBox(i_Bnum), gBox(i_Bnum).disp(ii_Dnum), gSegmentStart_ptNum, gSegmentEnd_ptNum, gEndUser_GRAPHICS)
+                                If gProcessSegmentsInsteadOfScans And (gDigiChan(cNum).massageType <> jFFTMassage) Then
+                                    Plot_Segment_OneDisp(bNum, dNum, gBox(bNum), gBox(bNum).disp(dNum), gSegmentStart_ptNum, gSegmentEnd_ptNum, gEndUser_GRAPHICS)
                                 ElseIf gTheNextDataAccessWillPullToTheEndOfAScan Then
-                                    Plot_Segment_OneDisp(i_Bnum, ii_Dnum, gBox(i_Bnum), gBox(i_Bnum).disp(ii_Dnum), 0, gDigiChan(gD_NumVb).dataArrayY.numValidPts - 1, gEndUser_GRAPHICS)
+                                    Plot_Segment_OneDisp(bNum, dNum, gBox(bNum), gBox(bNum).disp(dNum), 0, gDigiChan(cNum).dataArrayY.numValidPts - 1, gEndUser_GRAPHICS)
                                 End If
                             End If
-                        Next gD_NumVb
+                        Next cNum
                     End If
 
                     'as long as this was not the last data access, keep the digitization running
@@ -562,16 +562,16 @@ doneServicing:
 
         Dim fnVal As Short, modNum As Short, netNum As Short, devNum As Short, chanNum As Short
 
-        ' These locals shadow the module globals of the same name, so this blocking loop leaves
-        ' alone the flags the timer service routine relies on.
-        Dim IsTheNextDataAccessTheLast_ofEntireDigitization As Short, gTheNextDataAccessWillPullToTheEndOfAScan As Short
-        Dim gControllerIsFinishedWithDigitization As Short, last_scanNum_base1_pulled_inFull As Integer, last_scanNum_base1_pushed_inFull As Integer
+        ' These locals keep this blocking loop apart from the module flags the timer service
+        ' routine relies on.
+        Dim IsTheNextDataAccessTheLast_ofEntireDigitization As Short, theNextDataAccessWillPullToTheEndOfAScan As Short
+        Dim controllerIsFinishedWithDigitization As Short, last_scanNum_base1_pulled_inFull As Integer, last_scanNum_base1_pushed_inFull As Integer
         Dim accessBufferAt_dpmStartAddr As Integer
         Dim numPointsToPull As Integer, numPointsAlreadyDigitized_base1 As Integer, myScanNumberToDigitize_base1 As Integer
 
-        Dim gD_NumVb As Short, accessingAnInternalDataBufferWithAlgorithm As Short
+        Dim cNum As Short, accessingAnInternalDataBufferWithAlgorithm As Short
 
-        Dim measurementError As Short
+        Dim channelExists As Short
         Dim showDialogUponErrorState As Short
 
 
@@ -585,25 +585,25 @@ doneServicing:
             If stripChartRecorder <> 0 Then stripChartRecorder = True
             If processOneScanAtATime <> 0 Then processOneScanAtATime = True
             'Check if all the requested channels exist.
-            For gD_NumVb = 0 To numDigiCh - 1
+            For cNum = 0 To numDigiCh - 1
                 ' Both calls here pass net, mod, dev, chan in that order; keep them in step.
-                GetChannelAddress(digiChAddr(gD_NumVb).chAddrDLL, netNum, modNum, devNum, chanNum)
+                GetChannelAddress(digiChAddr(cNum).chAddrDLL, netNum, modNum, devNum, chanNum)
 
-                measurementError = THIS_CHANNEL_EXISTS(CByte(netNum), CByte(modNum), CByte(devNum), CByte(chanNum))
-                If measurementError = FALSE Then
-                    fnVal = NotifyWeCannotLocateThisChannel(digiChAddr(gD_NumVb).chAddrDLL)
+                channelExists = THIS_CHANNEL_EXISTS(CByte(netNum), CByte(modNum), CByte(devNum), CByte(chanNum))
+                If channelExists = FALSE Then
+                    fnVal = NotifyWeCannotLocateThisChannel(digiChAddr(cNum).chAddrDLL)
                     ' Exits before anything is attached, so no detach is needed.
                     Exit Function
                 End If
 
-            Next gD_NumVb
+            Next cNum
 
             'regardless of ptsPerScan, we always prepare the vb arrays to be large enough to accept the maximum size buffer the next
             'digitize command could possibly give us.
-            For gD_NumVb = 0 To numDigiCh - 1
+            For cNum = 0 To numDigiCh - 1
 
-                ReDim Preserve gDigiChan(gD_NumVb).dataArrayY.data(ptsPerScan + 2)
-            Next gD_NumVb
+                ReDim Preserve gDigiChan(cNum).dataArrayY.data(ptsPerScan + 2)
+            Next cNum
 
 
             'This will link our digitizing buffers to the driver DLL digitize buffers.
@@ -625,8 +625,8 @@ doneServicing:
             Do
                 fnVal = Service_All_iNet_Digitize_Buffers(1, _
                                             IsTheNextDataAccessTheLast_ofEntireDigitization, _
-                                            gTheNextDataAccessWillPullToTheEndOfAScan, _
-                                            gControllerIsFinishedWithDigitization, _
+                                            theNextDataAccessWillPullToTheEndOfAScan, _
+                                            controllerIsFinishedWithDigitization, _
                                             last_scanNum_base1_pulled_inFull, _
                                             last_scanNum_base1_pushed_inFull)
                 If (ErrorHere(fnVal, "ServiceDigitizeBuffers()")) Then GoTo cleanExit
@@ -634,13 +634,13 @@ doneServicing:
                 numPointsToPull = 0  'reset this variable to keep track how many points we pull with the last access command
                 ' Here the scan-end flag is compared with 1, while the timer path tests it for
                 ' nonzero.
-                If (processOneScanAtATime = 0) Or (gTheNextDataAccessWillPullToTheEndOfAScan = 1) Then
-                    For gD_NumVb = 0 To numDigiCh - 1
+                If (processOneScanAtATime = 0) Or (theNextDataAccessWillPullToTheEndOfAScan = 1) Then
+                    For cNum = 0 To numDigiCh - 1
                         accessingAnInternalDataBufferWithAlgorithm = FALSE
 
-                        fnVal = Access_Digitized_Data_In_Ram_Buffer(digiChAddr(gD_NumVb).chAddrDLL, accessingAnInternalDataBufferWithAlgorithm, accessBufferAt_dpmStartAddr, numPointsAlreadyDigitized_base1, numPointsToPull, myScanNumberToDigitize_base1)
+                        fnVal = Access_Digitized_Data_In_Ram_Buffer(digiChAddr(cNum).chAddrDLL, accessingAnInternalDataBufferWithAlgorithm, accessBufferAt_dpmStartAddr, numPointsAlreadyDigitized_base1, numPointsToPull, myScanNumberToDigitize_base1)
                         If (ErrorHere(fnVal, "AccessDigitizeData()")) Then GoTo cleanExit
-                    Next gD_NumVb
+                    Next cNum
                 End If
 
             Loop While IsTheNextDataAccessTheLast_ofEntireDigitization = 0
@@ -752,7 +752,7 @@ cleanExit:
 
     'NOTE: this stop function can be called when the channels are NOT digitizing or when they are digitizing.
     Public Function DigitizeProcess_Stop() As Short
-        Dim i_Bnum As Short
+        Dim bNum As Short
 
         Dim returnValue As Short
         returnValue = FALSE
@@ -790,10 +790,10 @@ cleanExit:
         returnValue = VbDataBuffers_DetachFromDLLUserBuffers(gNumDigiCh, gDigiChan)
 
         'erase all the markers of the Graph when stopping
-        For i_Bnum = 0 To gNumBoxes - 1
-            Marker_Draw_Line_OneBox(i_Bnum, -1, gBox(i_Bnum), gEndUser_GRAPHICS)
-            Marker_Draw_Text_OneBox(i_Bnum, gBox(i_Bnum), gEndUser_GRAPHICS)
-        Next i_Bnum
+        For bNum = 0 To gNumBoxes - 1
+            Marker_Draw_Line_OneBox(bNum, -1, gBox(bNum), gEndUser_GRAPHICS)
+            Marker_Draw_Text_OneBox(bNum, gBox(bNum), gEndUser_GRAPHICS)
+        Next bNum
 
         ' The post-acquisition hook runs last, after the buffers are unpinned and the markers
         ' erased.
@@ -810,7 +810,7 @@ cleanExit:
     'while they are attached. Only the address of the array is passed to the driver, the data is not copied.
     Public Function VbDataBuffers_AttachToDLLUserBuffers(ByRef numDigiCh As Short, ByRef digiChAddr() As chAddr, ByVal ptsPerScan As Integer) As Short
         Dim tempLong As Long
-        Dim bNum As Short, returnVar As Short
+        Dim cNum As Short, returnVar As Short
 
         'Need to make sure we set up all the correct channels first.
         returnVar = DisableAllChannelsForDigitizing()
@@ -819,9 +819,9 @@ cleanExit:
             Exit Function
         End If
 
-        For bNum = 0 To numDigiCh - 1
+        For cNum = 0 To numDigiCh - 1
 
-            With digiChAddr(bNum)
+            With digiChAddr(cNum)
 
 
                 If (.dataArrayY.arrayIsPinned = True) Then
@@ -838,7 +838,7 @@ cleanExit:
                 .dataArrayY.pinnedAddress = VbFlt32Array_to_Address(.dataArrayY.data, .dataArrayY.gcHandle)
                 .dataArrayY.arrayIsPinned = True
                 ' The user buffer's address and size are set before its digitizing is turned on.
-                returnVar = SetField_int32(digiChAddr(bNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserBufferAddr, .dataArrayY.pinnedAddress)
+                returnVar = SetField_int32(digiChAddr(cNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserBufferAddr, .dataArrayY.pinnedAddress)
                 ' Exit For leaves the channels already handled pinned and switched on. The caller
                 ' must detach, as Digitize_iNet_Data does through cleanExit.
                 If (ErrorHere(returnVar, "SetField_int32(userAddr)")) Then Exit For
@@ -847,14 +847,14 @@ cleanExit:
                 ' 4000. The pinned array must hold at least ptsPerScan points, which holds while
                 ' numBufferPts is ptsPerScan + 2.
                 tempLong = 4 * ptsPerScan
-                returnVar = SetField_int32(digiChAddr(bNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserPtrSizeInBytes, tempLong)
+                returnVar = SetField_int32(digiChAddr(cNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserPtrSizeInBytes, tempLong)
                 If (ErrorHere(returnVar, "SetField_int32(userBuffSize)")) Then Exit For
 
                 'Make the chan digitize "on"
-                returnVar = SetField_int32(digiChAddr(bNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_DigitizeOnOff, ion_gOnOffPopup_On)
+                returnVar = SetField_int32(digiChAddr(cNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_DigitizeOnOff, ion_gOnOffPopup_On)
                 If (ErrorHere(returnVar, "SetField_int32(digitizeOnOff)")) Then Exit For
             End With
-        Next bNum
+        Next cNum
 
         VbDataBuffers_AttachToDLLUserBuffers = returnVar
     End Function
@@ -864,7 +864,7 @@ cleanExit:
 
         Dim numBytesPerBuffer As Long
         Dim targetAddress As Long
-        Dim returnVar As Short, bNum As Short, bufferSize As Long
+        Dim returnVar As Short, cNum As Short, bufferSize As Long
         Dim dataValue As Double
 
         returnVar = Set_iNet_TIMING_Parameters(CSng(gSampleRate_nextDigi), gPtsPerScan_nextDigi + 6, gNumScans, gContinuousScans, Digitize_Strategy, DISABLE_ALL_OTHER_DIGITIZING_CHANNELS, DISABLE_IN_PROTECTED_PARAMETER_AREA)
@@ -873,41 +873,41 @@ cleanExit:
         returnVar = DisableAllChannelsForDigitizing() 'then sets the Digitize on
         If (ErrorHere(returnVar, "ctd2")) Then Exit Sub
 
-        For bNum = 0 To gNumDigiCh - 1
-            returnVar = SetField_int32(gDigiChan(bNum).chAddrDLL, sgt_Display, fldNum_Display_dispOnOff, ion_gOnOffPopup_On)
+        For cNum = 0 To gNumDigiCh - 1
+            returnVar = SetField_int32(gDigiChan(cNum).chAddrDLL, sgt_Display, fldNum_Display_dispOnOff, ion_gOnOffPopup_On)
             If (ErrorHere(returnVar, "ctd3")) Then Exit Sub
-        Next bNum
+        Next cNum
 
         ' The driver buffer's address and size are read only after the timing, channel enable and
         ' setup steps above.
         Call Macro_Utilities.SET_UP_DIGITIZATION()
 
-        For bNum = 0 To gNumDigiCh - 1
+        For cNum = 0 To gNumDigiCh - 1
 
             'Before we proceed, we check to see if the buffers have enough memory allocated.
-            bufferSize = GetField_int32(gDigiChan(bNum).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddrSizeInBytes, returnVar)
+            bufferSize = GetField_int32(gDigiChan(cNum).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddrSizeInBytes, returnVar)
             If (ErrorHere(returnVar, "ctd6")) Then Exit Sub
 
-            numBytesPerBuffer = gDigiChan(bNum).dataArrayY.numValidPts * 4
+            numBytesPerBuffer = gDigiChan(cNum).dataArrayY.numValidPts * 4
             'Compare the size of the Digitize DMA buffer with the size of the data
             If (numBytesPerBuffer > bufferSize) Then
                 ErrorHere(1, "BufferTooSmall")
                 Exit Sub
             End If
 
-            targetAddress = GetField_int32(gDigiChan(bNum).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddr, returnVar)
+            targetAddress = GetField_int32(gDigiChan(cNum).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddr, returnVar)
             If (ErrorHere(returnVar, "ctd7")) Then Exit Sub
 
             If (numBytesPerBuffer > 0) Then
-                dataValue = gDigiChan(bNum).dataArrayY.data(numBytesPerBuffer / 4 - 1)
+                dataValue = gDigiChan(cNum).dataArrayY.data(numBytesPerBuffer / 4 - 1)
             End If
 
-            iNet_memcopy_flt32_addr(gDigiChan(bNum).dataArrayY.data, targetAddress, numBytesPerBuffer / 4)
+            iNet_memcopy_flt32_addr(gDigiChan(cNum).dataArrayY.data, targetAddress, numBytesPerBuffer / 4)
             'tell the controller how many new values were loaded into the buffer.
-            returnVar = SetField_int32(gDigiChan(bNum).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_PtNumIn, numBytesPerBuffer / 4)
+            returnVar = SetField_int32(gDigiChan(cNum).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_PtNumIn, numBytesPerBuffer / 4)
             If (ErrorHere(returnVar, "ctd8")) Then Exit Sub
 
-        Next bNum
+        Next cNum
     End Sub
 
 
@@ -916,30 +916,30 @@ cleanExit:
     Public Sub VbDataBuffers_CopyFromDLLDvrBuffers()
         Dim bufferPointer As Long, ptsTransfered As Long, bufferSize As Long
 
-        Dim cNum_vb As Short, returnVar As Short
+        Dim cNum As Short, returnVar As Short
 
-        For cNum_vb = 0 To gNumDigiCh - 1
+        For cNum = 0 To gNumDigiCh - 1
 
-            bufferPointer = GetField_int32(gDigiChan(cNum_vb).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddr, returnVar)
+            bufferPointer = GetField_int32(gDigiChan(cNum).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddr, returnVar)
             If (ErrorHere(returnVar, "cfd1")) Then Exit For
 
-            bufferSize = GetField_int32(gDigiChan(cNum_vb).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddrSizeInBytes, returnVar)
+            bufferSize = GetField_int32(gDigiChan(cNum).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddrSizeInBytes, returnVar)
             If (ErrorHere(returnVar, "cfd2")) Then Exit For
             ' Bytes to points, at 4 bytes each.
             ptsTransfered = bufferSize / 4
             ' Clamped so the copy never exceeds numBufferPts points, even when the driver buffer
             ' is larger.
-            If (ptsTransfered > gDigiChan(cNum_vb).dataArrayY.numBufferPts) Then ptsTransfered = gDigiChan(cNum_vb).dataArrayY.numBufferPts
+            If (ptsTransfered > gDigiChan(cNum).dataArrayY.numBufferPts) Then ptsTransfered = gDigiChan(cNum).dataArrayY.numBufferPts
 
-            ReDim Preserve gDigiChan(cNum_vb).dataArrayY.data(gDigiChan(cNum_vb).dataArrayY.numBufferPts)
+            ReDim Preserve gDigiChan(cNum).dataArrayY.data(gDigiChan(cNum).dataArrayY.numBufferPts)
 
             If (ptsTransfered > 0) Then
-                iNet_memcopy_addr_flt32(bufferPointer, gDigiChan(cNum_vb).dataArrayY.data, ptsTransfered)
+                iNet_memcopy_addr_flt32(bufferPointer, gDigiChan(cNum).dataArrayY.data, ptsTransfered)
             End If
 
-            returnVar = SetField_int32(gDigiChan(cNum_vb).chAddrDLL, sgt_Display, fldNum_Display_dispOnOff, ion_gOnOffPopup_Off)
+            returnVar = SetField_int32(gDigiChan(cNum).chAddrDLL, sgt_Display, fldNum_Display_dispOnOff, ion_gOnOffPopup_Off)
             If (ErrorHere(returnVar, "cfd3")) Then Exit For
-        Next cNum_vb
+        Next cNum
 
     End Sub
 
@@ -982,9 +982,9 @@ cleanExit:
                         ByVal massageType As Short, ByVal runEndUser_SegmentProcessor As Short) As Short
 
         Dim fnVal As Short
-        Dim netStatus As Byte, devStatus As Byte, modStatus As Byte, chanStatus As Byte
+        Dim netNum As Byte, devNum As Byte, modNum As Byte, chanNum As Byte
         Dim netMax As Short, devMax As Short, modMax As Short, chanMax As Short
-        Dim chanVar As Short, digiInputVarStatus As Short
+        Dim fieldExists As Short, digiInputVarStatus As Short
         fnVal = FALSE
 
         'RESET THE LIST OF ACTIVE DIGITIZE Channels
@@ -995,39 +995,39 @@ cleanExit:
         fnVal = Get_iNet_Error()
         If (ErrorHere(fnVal, "GET_NUMBER_OF_NETWORKS()")) Then GoTo cleanExit
 
-        For netStatus = 1 To netMax
-            devMax = GET_NUMBER_OF_DEVICES(netStatus)
+        For netNum = 1 To netMax
+            devMax = GET_NUMBER_OF_DEVICES(netNum)
             fnVal = Get_iNet_Error()
             If (ErrorHere(fnVal, "GET_NUMBER_OF_DEVICES()")) Then Exit For
 
-            For devStatus = 1 To devMax
-                modMax = GET_NUMBER_OF_MODULES(netStatus, devStatus)
+            For devNum = 1 To devMax
+                modMax = GET_NUMBER_OF_MODULES(netNum, devNum)
                 fnVal = Get_iNet_Error()
                 If (ErrorHere(fnVal, "GET_NUMBER_OF_MODULES()")) Then GoTo cleanExit
 
-                For modStatus = 1 To modMax
-                    chanMax = GET_NUMBER_OF_CHANNELS(netStatus, devStatus, modStatus)
+                For modNum = 1 To modMax
+                    chanMax = GET_NUMBER_OF_CHANNELS(netNum, devNum, modNum)
                     fnVal = Get_iNet_Error()
                     If (ErrorHere(fnVal, "GET_NUMBER_OF_CHANNELS()")) Then GoTo cleanExit
 
-                    For chanStatus = 1 To chanMax
+                    For chanNum = 1 To chanMax
                         ' Checks that the field exists before reading it. Channels without the
                         ' display on/off field are skipped, and only those switched On are added.
-                        chanVar = THIS_FIELD_EXISTS(netStatus, devStatus, modStatus, chanStatus, sgt_Display, fldNum_Display_dispOnOff)
-                        If (chanVar = 1) Then
-                            digiInputVarStatus = iNet_int32(netStatus, devStatus, modStatus, chanStatus, sgt_Display, fldNum_Display_dispOnOff, intention_getValue, 0)
+                        fieldExists = THIS_FIELD_EXISTS(netNum, devNum, modNum, chanNum, sgt_Display, fldNum_Display_dispOnOff)
+                        If (fieldExists = 1) Then
+                            digiInputVarStatus = iNet_int32(netNum, devNum, modNum, chanNum, sgt_Display, fldNum_Display_dispOnOff, intention_getValue, 0)
                             If (digiInputVarStatus = ion_gOnOffPopup_On) Then
 
                                 ' The result is ignored, so a channel that cannot be located is
                                 ' still added by DigitizeList_AddOneItem.
-                                DigitizeList_AddOneItem(netStatus, devStatus, modStatus, chanStatus, massageType, runEndUser_SegmentProcessor)
+                                DigitizeList_AddOneItem(netNum, devNum, modNum, chanNum, massageType, runEndUser_SegmentProcessor)
 
                             End If
-                        End If ' chanVar = 1
-                    Next chanStatus
-                Next modStatus
-            Next devStatus
-        Next netStatus
+                        End If ' fieldExists = 1
+                    Next chanNum
+                Next modNum
+            Next devNum
+        Next netNum
 
 cleanExit:
         DigitizeList_CopyFromDriverDLL = fnVal

@@ -208,9 +208,9 @@ ionWiringFunction_Error:
         '  going to try to overwrite memory outside of the cStr, we need to
         '  make sure the VB_string is shorter than the cString length
         Dim dest_cStrAddr As Integer
-        Dim dest_cStrInfo As GCHandle
-        dest_cStrInfo = GCHandle.Alloc(cString, GCHandleType.Pinned)
-        dest_cStrAddr = dest_cStrInfo.AddrOfPinnedObject.ToInt32
+        Dim dest_gch As GCHandle
+        dest_gch = GCHandle.Alloc(cString, GCHandleType.Pinned)
+        dest_cStrAddr = dest_gch.AddrOfPinnedObject.ToInt32
         Dim cStrLength As Integer
         cStrLength = cString.Length
 
@@ -225,13 +225,13 @@ ionWiringFunction_Error:
         vbStrLength = VB_string.Length
 
         If vbStrLength > cStrLength - 1 Then
-            dest_cStrInfo.Free()
+            dest_gch.Free()
             System.Runtime.InteropServices.Marshal.FreeHGlobal(vbStr_addr)
             Error("cStr in Copy_VbStr_TO_cStr() needs to be longer")
         End If
         ' Length + 1 bytes are copied so the terminating zero comes along: "abc" copies 4 bytes.
         iNet_memcopy(vbStr_VBaddr, dest_cStrAddr, vbStrLength + 1)
-        dest_cStrInfo.Free()
+        dest_gch.Free()
         System.Runtime.InteropServices.Marshal.FreeHGlobal(vbStr_addr)
     End Sub
 
@@ -242,11 +242,11 @@ ionWiringFunction_Error:
     Public Sub Copy_cStr_TO_VbStr(ByRef cString() As Char, ByRef VB_string As String)
         ' get the address of the c-Style string
         Dim cStr_addr As Integer
-        Dim gch_acqScanParams As GCHandle
-        gch_acqScanParams = GCHandle.Alloc(cString, GCHandleType.Pinned)
-        cStr_addr = gch_acqScanParams.AddrOfPinnedObject.ToInt32
+        Dim cStr_gch As GCHandle
+        cStr_gch = GCHandle.Alloc(cString, GCHandleType.Pinned)
+        cStr_addr = cStr_gch.AddrOfPinnedObject.ToInt32
         VB_string = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(cStr_addr)
-        gch_acqScanParams.Free()
+        cStr_gch.Free()
     End Sub
 
     ''' <summary>
