@@ -362,7 +362,6 @@ Friend Class EndUser_Window
 					
 					If StrComp(recordName, "EndUser_Start") = 0 Then
 						' The start record carries nothing more to store.
-						recordValue = recordValue * 1
 					ElseIf StrComp(recordName, "gAnalysis_Min") = 0 Then 
 						gAnalysis_Min(chIndex) = recordValue
 					ElseIf StrComp(recordName, "gAnalysis_Max") = 0 Then 

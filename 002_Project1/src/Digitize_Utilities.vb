@@ -809,7 +809,6 @@ cleanExit:
     'the data directly into the pinned vb data arrays, so the garbage collector must not move them
     'while they are attached. Only the address of the array is passed to the driver, the data is not copied.
     Public Function VbDataBuffers_AttachToDLLUserBuffers(ByRef numDigiCh As Short, ByRef digiChAddr() As chAddr, ByVal ptsPerScan As Integer) As Short
-        Dim tempLong As Long
         Dim cNum As Short, returnVar As Short
 
         'Need to make sure we set up all the correct channels first.
@@ -846,8 +845,7 @@ cleanExit:
                 ' The driver takes the buffer size in bytes, 4 per point, so 1000 points give
                 ' 4000. The pinned array must hold at least ptsPerScan points, which holds while
                 ' numBufferPts is ptsPerScan + 2.
-                tempLong = 4 * ptsPerScan
-                returnVar = SetField_int32(digiChAddr(cNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserPtrSizeInBytes, tempLong)
+                returnVar = SetField_int32(digiChAddr(cNum).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserPtrSizeInBytes, 4 * ptsPerScan)
                 If (ErrorHere(returnVar, "SetField_int32(userBuffSize)")) Then Exit For
 
                 'Make the chan digitize "on"

@@ -2073,10 +2073,10 @@ Part1:
             'The relevant pen size will either be thin or thick depending on the case.
             Call Set_gEndUser_PEN(kBlue, g_form)  ' kBlue or kRed
 
-            Dim v, h, pointStep, ptIndex As Integer
+            Dim xCoord, yCoord, pointStep, ptIndex As Integer
             Dim xEUData, yEUData As Single
-            Dim memory_h, memory_v As Integer
-            Dim na_ As Short
+            Dim prev_xCoord, prev_yCoord As Integer
+            Dim havePreviousPoint As Short
 
             'If the display is time versus frequency then this is the relevant indexing structure.
             With thisDisp
@@ -2103,7 +2103,7 @@ Part1:
                     If (first_ptNum > 0) Then first_ptNum = first_ptNum - 1
                     ' realized last_ptNum doesn't need to go past numPts_current-1 because it is just used as a
                     ' loop bound.
-                    na_ = 0
+                    havePreviousPoint = 0
                     ' For long time displays only every n-th point is drawn.
                     pointStep = IIf(isXYDisplay, 1, Int(thisDisp.dispWidth_numPts / 2048) + 1)
 
@@ -2115,8 +2115,8 @@ Part1:
                         gEndUser_PEN.Width = 1.0F
                     End If
 
-                    ' h = calculated Crt-pix location based on scale and position in the y direction.
-                    'v = calculated Crt-pix location based on scale and position in the x direction.
+                    ' yCoord = calculated Crt-pix location based on scale and position in the y direction.
+                    'xCoord = calculated Crt-pix location based on scale and position in the x direction.
 
                     For ptIndex = first_ptNum To last_ptNum Step pointStep
                         If (thisDisp.cNum = NO_DIGI_CHAN) Then
@@ -2128,10 +2128,10 @@ Part1:
                         ' y is mapped with the offsets from vScale_SetWithNew_yEU_values_OneDisp.
                         ' The result is then kept one pixel inside the display's top and bottom
                         ' lines, so out-of-range data does not draw over the borders.
-                        h = (yEUData + thisDisp.plotOffset_yEU) * thisDisp.yCoord_Per_yEU
-                        If (h < thisDisp.dispTop_yCoord) Then h = thisDisp.dispTop_yCoord + 1
+                        yCoord = (yEUData + thisDisp.plotOffset_yEU) * thisDisp.yCoord_Per_yEU
+                        If (yCoord < thisDisp.dispTop_yCoord) Then yCoord = thisDisp.dispTop_yCoord + 1
                         'Since Visual basic has reverse_y axis i.e. larger values are closer to the top, change it here.
-                        If (h > thisDisp.dispBot_yCoord) Then h = thisDisp.dispBot_yCoord - 1
+                        If (yCoord > thisDisp.dispBot_yCoord) Then yCoord = thisDisp.dispBot_yCoord - 1
 
                         ' For a digitizing channel, the x values come from the Y data of the next
                         ' channel, cNum + 1. For other displays they come from the display's own
@@ -2142,37 +2142,36 @@ Part1:
                             Else
                                 xEUData = gDigiChan(thisDisp.cNum + 1).dataArrayY.data(ptIndex)
                             End If
-                            v = ((xEUData - thisDisp.dispLeft_xEU) * thisDisp.xCoord_Per_xEU) + thisDisp.dispLeft_xCoord
-                            If (v < thisDisp.dispLeft_xCoord) Then v = thisDisp.dispLeft_xCoord + 1
-                            If (v > thisDisp.dispRight_xCoord) Then v = thisDisp.dispRight_xCoord - 1
+                            xCoord = ((xEUData - thisDisp.dispLeft_xEU) * thisDisp.xCoord_Per_xEU) + thisDisp.dispLeft_xCoord
+                            If (xCoord < thisDisp.dispLeft_xCoord) Then xCoord = thisDisp.dispLeft_xCoord + 1
+                            If (xCoord > thisDisp.dispRight_xCoord) Then xCoord = thisDisp.dispRight_xCoord - 1
 
                         Else        ' type nonDigitizeconndxThischannel
                             ' Y-index displays place points by point number, relative to the
                             ' display's left point.
-                            v = ((ptIndex - thisDisp.dispLeft_ptNum) * thisDisp.xCoord_Per_ptNum) + thisDisp.dispLeft_xCoord
+                            xCoord = ((ptIndex - thisDisp.dispLeft_ptNum) * thisDisp.xCoord_Per_ptNum) + thisDisp.dispLeft_xCoord
                         End If
 
-                        'The "memory" variables exist from the last time this section of code was called
+                        'The "prev" variables exist from the last time this section of code was called
                         'It doesn't plot the first point, just the line made between the current and the previous Points.
-                        If (na_) Then
-                            ' memory_h holds the previous x and memory_v the previous y. This
-                            ' matches the DrawLine order (x1, y1, x2, y2), while h and v hold the
-                            ' current y and x.
-                            g_form.DrawLine(gEndUser_PEN, memory_h, memory_v, v, h)
+                        If (havePreviousPoint) Then
+                            ' The line runs from the previous point to this one, in DrawLine's
+                            ' (x1, y1, x2, y2) order.
+                            g_form.DrawLine(gEndUser_PEN, prev_xCoord, prev_yCoord, xCoord, yCoord)
                             'Draw ellipses around the distinct points.
                             If ((thisDisp.dispWidth_numPts <= 64) And Not isXYDisplay) Then
                                 ' Circles mark individual samples only when the display spans 64
                                 ' points or fewer, and never on XY displays.
-                                g_form.DrawEllipse(gEndUser_PEN, v - TO_PIX_RADIUS, h - TO_PIX_RADIUS, TO_PIX_RADIUS * 2, TO_PIX_RADIUS * 2)
+                                g_form.DrawEllipse(gEndUser_PEN, xCoord - TO_PIX_RADIUS, yCoord - TO_PIX_RADIUS, TO_PIX_RADIUS * 2, TO_PIX_RADIUS * 2)
                             End If
                         Else
                             ' The first point only seeds the previous position; lines start from
                             ' the second point.
-                            na_ = TRUE
+                            havePreviousPoint = TRUE
                         End If
 
-                        memory_h = v
-                        memory_v = h
+                        prev_xCoord = xCoord
+                        prev_yCoord = yCoord
                     Next ptIndex
                 End If
             End With

@@ -288,18 +288,14 @@ ionWiringFunction_Error:
     ''' </summary>
     Public Function VbFlt32Array_to_Address(ByRef flt32array() As Single, ByRef gcHandle As GCHandle) As Integer
         gcHandle = GCHandle.Alloc(flt32array, GCHandleType.Pinned)
-        Dim addr As Integer
-        addr = gcHandle.AddrOfPinnedObject.ToInt32
-        VbFlt32Array_to_Address = addr
+        VbFlt32Array_to_Address = gcHandle.AddrOfPinnedObject.ToInt32
     End Function
     ''' <summary>
     ''' Same contract as VbFlt32Array_to_Address, for Short arrays.
     ''' </summary>
     Public Function VbInt16Array_to_Address(ByRef int16array() As Short, ByRef gcHandle As GCHandle) As Integer
         gcHandle = GCHandle.Alloc(int16array, GCHandleType.Pinned)
-        Dim addr As Integer
-        addr = gcHandle.AddrOfPinnedObject.ToInt32
-        VbInt16Array_to_Address = addr
+        VbInt16Array_to_Address = gcHandle.AddrOfPinnedObject.ToInt32
     End Function
 
 
@@ -401,12 +397,10 @@ ionWiringFunction_Error:
             Exit Sub
         End If
 
-        Dim windowType As Integer
         Dim iNetError As Short
         Dim resp_L As Integer, whichRecord As Integer
         Dim n_ATExit As Short
         Dim numDisp_forTestingIfDisplayIncreases As Integer, numExtraLines As Integer
-        Dim chIndex As Integer, scanIndex_base0 As Integer, Dispindex As Integer
         ' The comparison gives a Boolean, which becomes -1 (True) or 0 in this Short. The section
         ' tests below use the bitwise And and Not, so they depend on -1: -1 And 1 is 1, and Not -1
         ' is 0. If isSave held 1, Not 1 would be -2, and -2 And 2 is 2, so a load-only step could
@@ -499,7 +493,6 @@ ionWiringFunction_Error:
                     '
                     If StrComp(channelName, "TimingParams_Start") = 0 Then
                         ' The start marker only needs to be consumed; its value is not used.
-                        respNumber = respNumber * 1
 
                     ElseIf StrComp(channelName, "TimingParams_End") = 0 Then
                         Exit Do
@@ -554,22 +547,21 @@ ionWiringFunction_Error:
             ' The channel count rides in the value field of the start line, with index 0. The
             ' loader resizes gDigiChan from it before any channel line.
             For Dchan = 0 To gNumDigiCh - 1
-                chIndex = Dchan
                 '   Store {netNum_, deviceNum_, moduleNum_, chanNum_ } info now
-                WriteLine(resp_L, Dchan, "netNum", gDigiChan(chIndex).netNum)
-                WriteLine(resp_L, Dchan, "deviceNum", gDigiChan(chIndex).deviceNum)
-                WriteLine(resp_L, Dchan, "moduleNum", gDigiChan(chIndex).moduleNum)
-                WriteLine(resp_L, Dchan, "chanNum", gDigiChan(chIndex).chanNum)
+                WriteLine(resp_L, Dchan, "netNum", gDigiChan(Dchan).netNum)
+                WriteLine(resp_L, Dchan, "deviceNum", gDigiChan(Dchan).deviceNum)
+                WriteLine(resp_L, Dchan, "moduleNum", gDigiChan(Dchan).moduleNum)
+                WriteLine(resp_L, Dchan, "chanNum", gDigiChan(Dchan).chanNum)
 
                 ' store the fields
-                WriteLine(resp_L, Dchan, "bNum", gDigiChan(chIndex).bNum)
-                WriteLine(resp_L, Dchan, "dNum", gDigiChan(chIndex).dNum)
-                WriteLine(resp_L, Dchan, "numValidPts", gDigiChan(chIndex).dataArrayY.numValidPts)
-                WriteLine(resp_L, Dchan, "numBufferPts", gDigiChan(chIndex).dataArrayY.numBufferPts)
-                WriteLine(resp_L, Dchan, "ptsPerXunit", gDigiChan(chIndex).dataArrayY.ptsPerXunit)
-                WriteLine(resp_L, Dchan, "firstPt_Xunits", gDigiChan(chIndex).dataArrayY.firstPt_Xunits)
-                WriteLine(resp_L, Dchan, "massageType", gDigiChan(chIndex).massageType)
-                WriteLine(resp_L, Dchan, "runD", gDigiChan(chIndex).runEndUser_SegmentProcessor)
+                WriteLine(resp_L, Dchan, "bNum", gDigiChan(Dchan).bNum)
+                WriteLine(resp_L, Dchan, "dNum", gDigiChan(Dchan).dNum)
+                WriteLine(resp_L, Dchan, "numValidPts", gDigiChan(Dchan).dataArrayY.numValidPts)
+                WriteLine(resp_L, Dchan, "numBufferPts", gDigiChan(Dchan).dataArrayY.numBufferPts)
+                WriteLine(resp_L, Dchan, "ptsPerXunit", gDigiChan(Dchan).dataArrayY.ptsPerXunit)
+                WriteLine(resp_L, Dchan, "firstPt_Xunits", gDigiChan(Dchan).dataArrayY.firstPt_Xunits)
+                WriteLine(resp_L, Dchan, "massageType", gDigiChan(Dchan).massageType)
+                WriteLine(resp_L, Dchan, "runD", gDigiChan(Dchan).runEndUser_SegmentProcessor)
             Next Dchan
             If n_ATExit <> 0 Then
                 Exit Sub
@@ -605,38 +597,37 @@ ionWiringFunction_Error:
                         ' With a count of zero, the start line itself lands here and is counted.
                         numExtraLines = numExtraLines + 1
                     Else
-                        chIndex = Dchan
                         If StrComp(channelName, "DigitizeData_End") = 0 Then
                             Exit Do
                         ElseIf StrComp(channelName, "DigitizeData_Start") = 0 Then
-                            respNumber = respNumber * 1
+                            ' The start marker carries nothing more to store.
                         ElseIf StrComp(channelName, "netNum") = 0 Then
-                            gDigiChan(chIndex).netNum = respNumber
+                            gDigiChan(Dchan).netNum = respNumber
                         ElseIf StrComp(channelName, "deviceNum") = 0 Then
-                            gDigiChan(chIndex).deviceNum = respNumber
+                            gDigiChan(Dchan).deviceNum = respNumber
                         ElseIf StrComp(channelName, "moduleNum") = 0 Then
-                            gDigiChan(chIndex).moduleNum = respNumber
+                            gDigiChan(Dchan).moduleNum = respNumber
                         ElseIf StrComp(channelName, "chanNum") = 0 Then
-                            gDigiChan(chIndex).chanNum = respNumber
+                            gDigiChan(Dchan).chanNum = respNumber
 
                         ElseIf StrComp(channelName, "bNum") = 0 Then
                             ' CShort rounds half to even, so 2.5 becomes 2. A value outside -32768
                             ' to 32767 raises an error that goes to the handler.
-                            gDigiChan(chIndex).bNum = CShort(respNumber)
+                            gDigiChan(Dchan).bNum = CShort(respNumber)
                         ElseIf StrComp(channelName, "dNum") = 0 Then
-                            gDigiChan(chIndex).dNum = CShort(respNumber)
+                            gDigiChan(Dchan).dNum = CShort(respNumber)
                         ElseIf StrComp(channelName, "numValidPts") = 0 Then
-                            gDigiChan(chIndex).dataArrayY.numValidPts = respNumber
+                            gDigiChan(Dchan).dataArrayY.numValidPts = respNumber
                         ElseIf StrComp(channelName, "numBufferPts") = 0 Then
-                            gDigiChan(chIndex).dataArrayY.numBufferPts = respNumber
+                            gDigiChan(Dchan).dataArrayY.numBufferPts = respNumber
                         ElseIf StrComp(channelName, "ptsPerXunit") = 0 Then
-                            gDigiChan(chIndex).dataArrayY.ptsPerXunit = respNumber
+                            gDigiChan(Dchan).dataArrayY.ptsPerXunit = respNumber
                         ElseIf StrComp(channelName, "firstPt_Xunits") = 0 Then
-                            gDigiChan(chIndex).dataArrayY.firstPt_Xunits = respNumber
+                            gDigiChan(Dchan).dataArrayY.firstPt_Xunits = respNumber
                         ElseIf StrComp(channelName, "massageType") = 0 Then
-                            gDigiChan(chIndex).massageType = respNumber
+                            gDigiChan(Dchan).massageType = respNumber
                         ElseIf StrComp(channelName, "runD") = 0 Then
-                            gDigiChan(chIndex).runEndUser_SegmentProcessor = respNumber
+                            gDigiChan(Dchan).runEndUser_SegmentProcessor = respNumber
                         Else
                             ' increment the number of extra Lines that we found
                             numExtraLines = numExtraLines + 1
@@ -645,10 +636,9 @@ ionWiringFunction_Error:
                 Loop While Not EOF(resp_L)
                 ' load the channel addresses of the loaded channels
                 For Dchan = 0 To gNumDigiCh - 1
-                    chIndex = Dchan
                     ' chAddrDLL is not stored in the file. It is rebuilt for each channel from the
                     ' four loaded numbers.
-                    LoadChannelAddress(gDigiChan(Dchan).chAddrDLL, gDigiChan(chIndex).netNum, gDigiChan(chIndex).deviceNum, gDigiChan(chIndex).moduleNum, gDigiChan(chIndex).chanNum)
+                    LoadChannelAddress(gDigiChan(Dchan).chAddrDLL, gDigiChan(Dchan).netNum, gDigiChan(Dchan).deviceNum, gDigiChan(Dchan).moduleNum, gDigiChan(Dchan).chanNum)
                 Next Dchan
 
                 '  Next set the vB Array to the contents of the DLL array
@@ -672,13 +662,12 @@ ionWiringFunction_Error:
             ' boxes at or past the current gNumBoxes are counted as unrecognized.
             WriteLine(resp_L, 0, "DisplayBox_Start", gNumBoxes)
             For boxIndex = 0 To gNumBoxes - 1
-                scanIndex_base0 = boxIndex
-                WriteLine(resp_L, boxIndex, "numDisp", gBox(scanIndex_base0).numDisp)
-                WriteLine(resp_L, boxIndex, "hPos_scroll_lastValue", gBox(scanIndex_base0).hPos_scroll_lastValue)
-                WriteLine(resp_L, boxIndex, "vPos_scroll_lastValue", gBox(scanIndex_base0).vPos_scroll_lastValue)
+                WriteLine(resp_L, boxIndex, "numDisp", gBox(boxIndex).numDisp)
+                WriteLine(resp_L, boxIndex, "hPos_scroll_lastValue", gBox(boxIndex).hPos_scroll_lastValue)
+                WriteLine(resp_L, boxIndex, "vPos_scroll_lastValue", gBox(boxIndex).vPos_scroll_lastValue)
                 ' added to fix a problem with loading a save file with a different
                 '  default autoAddPolicy
-                WriteLine(resp_L, boxIndex, "autoAddPolicy", gBox(scanIndex_base0).autoAddPolicy)
+                WriteLine(resp_L, boxIndex, "autoAddPolicy", gBox(boxIndex).autoAddPolicy)
                 If n_ATExit <> 0 Then
                     Exit Sub
                 End If
@@ -706,7 +695,6 @@ ionWiringFunction_Error:
                             numExtraLines = numExtraLines + 1
                         End If
                     Else
-                        scanIndex_base0 = boxIndex
                         If StrComp(channelName, "DisplayBox_Start") = 0 Then
                             whichRecord = respNumber
 
@@ -719,13 +707,13 @@ ionWiringFunction_Error:
                             numDisp_forTestingIfDisplayIncreases = respNumber
 
                         ElseIf StrComp(channelName, "hPos_scroll_lastValue") = 0 Then
-                            gBox(scanIndex_base0).hPos_scroll_lastValue = respNumber
+                            gBox(boxIndex).hPos_scroll_lastValue = respNumber
 
                         ElseIf StrComp(channelName, "vPos_scroll_lastValue") = 0 Then
-                            gBox(scanIndex_base0).vPos_scroll_lastValue = respNumber
+                            gBox(boxIndex).vPos_scroll_lastValue = respNumber
 
                         ElseIf StrComp(channelName, "autoAddPolicy") = 0 Then
-                            gBox(scanIndex_base0).autoAddPolicy = respNumber
+                            gBox(boxIndex).autoAddPolicy = respNumber
                         Else
                             ' This is a non-recognized case!
                             numExtraLines = numExtraLines + 1
@@ -747,15 +735,13 @@ ionWiringFunction_Error:
             ' Start and end lines carry box 0 and display 0 so that every line has four fields.
             For boxIndex = 0 To gNumBoxes - 1
                 For i = 0 To gBox(boxIndex).numDisp - 1
-                    scanIndex_base0 = boxIndex
-                    Dispindex = i
-                    WriteLine(resp_L, boxIndex, i, "left", gBox(scanIndex_base0).disp(Dispindex).dispLeft_xEU)
-                    WriteLine(resp_L, boxIndex, i, "right", gBox(scanIndex_base0).disp(Dispindex).dispRight_xEU)
-                    WriteLine(resp_L, boxIndex, i, "top", gBox(scanIndex_base0).disp(Dispindex).dispTop_yEu)
-                    WriteLine(resp_L, boxIndex, i, "bot", gBox(scanIndex_base0).disp(Dispindex).dispBot_yEu)
-                    WriteLine(resp_L, boxIndex, i, "showGrid", gBox(scanIndex_base0).disp(Dispindex).showGrid)
-                    WriteLine(resp_L, boxIndex, i, "cNum", gBox(scanIndex_base0).disp(Dispindex).cNum)
-                    WriteLine(resp_L, boxIndex, i, "displayType", gBox(scanIndex_base0).disp(Dispindex).displayType)
+                    WriteLine(resp_L, boxIndex, i, "left", gBox(boxIndex).disp(i).dispLeft_xEU)
+                    WriteLine(resp_L, boxIndex, i, "right", gBox(boxIndex).disp(i).dispRight_xEU)
+                    WriteLine(resp_L, boxIndex, i, "top", gBox(boxIndex).disp(i).dispTop_yEu)
+                    WriteLine(resp_L, boxIndex, i, "bot", gBox(boxIndex).disp(i).dispBot_yEu)
+                    WriteLine(resp_L, boxIndex, i, "showGrid", gBox(boxIndex).disp(i).showGrid)
+                    WriteLine(resp_L, boxIndex, i, "cNum", gBox(boxIndex).disp(i).cNum)
+                    WriteLine(resp_L, boxIndex, i, "displayType", gBox(boxIndex).disp(i).displayType)
                 Next i
                 If n_ATExit <> 0 Then
                     Exit Sub
@@ -791,9 +777,8 @@ ionWiringFunction_Error:
                             ' This runs before the marker checks. The start and end lines carry
                             ' box 0 and display 0, so even they add a display to box 0 when it has
                             ' none.
-                            windowType = i
                             ' we need to add another plot instance
-                            Add_DigitizeChannels_To_OneBox(boxIndex, windowType, windowType, kYindexDisplay, g_form)
+                            Add_DigitizeChannels_To_OneBox(boxIndex, i, i, kYindexDisplay, g_form)
                             ' If the box still has no display at index i, EndProgram_iNet ends the
                             ' process and the load never returns.
                             If i >= gBox(boxIndex).numDisp Then
@@ -801,28 +786,26 @@ ionWiringFunction_Error:
                             End If
                         End If
 
-                        scanIndex_base0 = boxIndex
-                        Dispindex = i
 
                         If StrComp(channelName, "DisplayInfo_Start") = 0 Then
-                            respNumber = respNumber * 1
+                            ' The start marker carries nothing more to store.
                         ElseIf StrComp(channelName, "DisplayInfo_End") = 0 Then
                             Exit Do
                         ElseIf StrComp(channelName, "left") = 0 Then
-                            gBox(scanIndex_base0).disp(Dispindex).dispLeft_xEU = respNumber
+                            gBox(boxIndex).disp(i).dispLeft_xEU = respNumber
                         ElseIf StrComp(channelName, "right") = 0 Then
-                            gBox(scanIndex_base0).disp(Dispindex).dispRight_xEU = respNumber
+                            gBox(boxIndex).disp(i).dispRight_xEU = respNumber
                         ElseIf StrComp(channelName, "top") = 0 Then
-                            gBox(scanIndex_base0).disp(Dispindex).dispTop_yEu = respNumber
+                            gBox(boxIndex).disp(i).dispTop_yEu = respNumber
                         ElseIf StrComp(channelName, "bot") = 0 Then
-                            gBox(scanIndex_base0).disp(Dispindex).dispBot_yEu = respNumber
+                            gBox(boxIndex).disp(i).dispBot_yEu = respNumber
                         ElseIf StrComp(channelName, "showGrid") = 0 Then
-                            gBox(scanIndex_base0).disp(Dispindex).showGrid = respNumber
+                            gBox(boxIndex).disp(i).showGrid = respNumber
 
                         ElseIf StrComp(channelName, "cNum") = 0 Then
-                            gBox(scanIndex_base0).disp(Dispindex).cNum = respNumber
+                            gBox(boxIndex).disp(i).cNum = respNumber
                         ElseIf StrComp(channelName, "displayType") = 0 Then
-                            gBox(scanIndex_base0).disp(Dispindex).displayType = respNumber
+                            gBox(boxIndex).disp(i).displayType = respNumber
                         Else
                             ' This is a non-recognized case!
                             numExtraLines = numExtraLines + 1
