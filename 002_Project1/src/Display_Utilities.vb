@@ -609,22 +609,22 @@ Module Display_Utilities
             '.dispBoxBot_yCoord is used interchangeably with the next one.
             .dispBoxBot_yCoord = enclosingRectangleF.Bottom
             'This gives it a usable minimum height.
-            Dim tempval As Object
-            tempval = .dispBoxTop_yCoord + ((HorizLabelBoxHeight * 2) + CrtPix_to_GraphicsPix(10, g_form))
+            Dim minBot_yCoord As Integer
+            minBot_yCoord = .dispBoxTop_yCoord + ((HorizLabelBoxHeight * 2) + CrtPix_to_GraphicsPix(10, g_form))
             ' Boxes are kept at least two label rows plus 10 screen pixels tall, and (below) at
             ' least 60 pixels wide, so the display band never has negative size.
-            If (.dispBoxBot_yCoord < tempval) Then .dispBoxBot_yCoord = tempval
+            If (.dispBoxBot_yCoord < minBot_yCoord) Then .dispBoxBot_yCoord = minBot_yCoord
 
             'This gives it a usable minimum width.
             If (.dispBoxRight_xCoord < .dispBoxLeft_xCoord + 60) Then .dispBoxRight_xCoord = .dispBoxLeft_xCoord + 60
 
 
             'Reserve a vertical label box on the far right side of the gBox, and scale in the two labels
-            Dim v As SizeF
+            Dim labelSize As SizeF
             ' The right-hand label column is sized to the width of a scientific-format label as
             ' produced by NumToStr, plus 10 screen pixels.
-            v = g_form.MeasureString("-8.88E-88", gEndUser_FONT)
-            .vLabelBoxLeft_xCoord = .dispBoxRight_xCoord - (v.Width + CrtPix_to_GraphicsPix(10, g_form))
+            labelSize = g_form.MeasureString("-8.88E-88", gEndUser_FONT)
+            .vLabelBoxLeft_xCoord = .dispBoxRight_xCoord - (labelSize.Width + CrtPix_to_GraphicsPix(10, g_form))
 
             'vSPACE = pixels between compresed hor. labels.
             'Reserve a Horizontal label box at the top and bottom of the gBox.
@@ -641,16 +641,16 @@ Module Display_Utilities
     End Sub
 
     Public Sub LastDisplay_Initialize(ByVal bNum As Short, ByVal displayType As Short, ByRef g_form As Graphics)
-        Dim v As Integer
-        v = gBox(bNum).numDisp - 1
-        gBox(bNum).disp(v).displayType = displayType
-        Dim m, d As Integer
+        Dim d As Integer
+        d = gBox(bNum).numDisp - 1
+        gBox(bNum).disp(d).displayType = displayType
+        Dim m As Integer
 
         ' Must run after numDisp is incremented and the disp array is resized. It sets up only the
         ' last display, and then lays out the whole box again, which resets view and markers.
-        Call gBox(bNum).disp(v).Initialize()
+        Call gBox(bNum).disp(d).Initialize()
         For m = 0 To 3
-            gBox(bNum).disp(v).valueAtMarker_yEU(m) = 0
+            gBox(bNum).disp(d).valueAtMarker_yEU(m) = 0
         Next m
         Call DisplayBox_Calculate_Enclosed_Displays(bNum, g_form)
     End Sub
@@ -1137,7 +1137,7 @@ Part1:
                     counter_label_text = gBox(bNum).disp(dNum).name
                     ToPrint = 0
                 End If
-                If (d = 0) Then     'we are drawing the top
+                If (d = 0) Then     'we are drawing the bottom
                     ' The label on the dispBot_yCoord line is lifted above it, and the label on
                     ' the dispTop_yCoord line is dropped below it, so both stay inside this
                     ' display's band.
@@ -2406,19 +2406,17 @@ Part1:
                 ' display 0's x scale.
                 counter_label_xCoord = .disp(TOP_DISPLAY_NUM).gridWidth_xCoord * d + .dispBoxLeft_xCoord
                 counter_label_x_g = counter_label_xCoord
-                Dim i As Integer
-                i = 0
                 counter_label_dataValue = _
-                ((counter_label_xCoord - .disp(i).dispLeft_xCoord) / .disp(i).xCoord_Per_xEU) + .disp(i).dispLeft_xEU
+                ((counter_label_xCoord - .disp(0).dispLeft_xCoord) / .disp(0).xCoord_Per_xEU) + .disp(0).dispLeft_xEU
                 'Makes sure that the increment is greater than one tenth.
-                If .disp(i).dispWidth_xEU > 0.1 Then counter_label_dataValue = Int(counter_label_dataValue * 1000 + 0.5) / 1000
+                If .disp(0).dispWidth_xEU > 0.1 Then counter_label_dataValue = Int(counter_label_dataValue * 1000 + 0.5) / 1000
                 counter_label_text = NumToStr(counter_label_dataValue)
 
                 'Draws all the vertical labels for both types of graphs.
-                Dim text_width As SizeF
+                Dim text_size As SizeF
                 Dim text_width_g As Integer
-                text_width = g_form.MeasureString(counter_label_text, gEndUser_FONT)
-                text_width_g = text_width.Width
+                text_size = g_form.MeasureString(counter_label_text, gEndUser_FONT)
+                text_width_g = text_size.Width
                 ' The first label is left-aligned just inside the box; the others are centred on
                 ' their grid line.
                 If (d = 0) Then
