@@ -993,12 +993,12 @@ Module Display_Utilities
     Public Function ValidObject(ByRef obj As Object) As Short
         ValidObject = FALSE
         ' Any error raised while testing leaves the result FALSE.
-        On Error GoTo Part1
+        On Error GoTo doneTesting
         If IsNothing(obj) Then Exit Function
         If IsDBNull(obj) Then Exit Function
         If IsReference(obj) = FALSE Then Exit Function
         ValidObject = TRUE
-Part1:
+doneTesting:
     End Function
 #End Region
 #Region "changes scale in y direction of all disps under one display box."

@@ -388,7 +388,7 @@ ionWiringFunction_Error:
     Public Sub SaveOrLoad_DataAndState(ByVal saveLoadEndUserData As Short, ByVal saveOrLoad As Short, ByVal doTimingInfo As Short, ByVal doDisplayBoxInfo As Short, ByVal doDisplayInfo As Short, ByVal doDigitizeData As Short, ByVal reportOnUnrecognizedLines As Short, ByRef g_form As System.Drawing.Graphics)
         Dim boxIndex As Short, Dchan As Short, i As Short
         Dim respNumber As Double
-        Dim channelName As String, data_Filepath As String
+        Dim fieldName As String, data_Filepath As String
 
         ' if we are digitizing, then abort
         If gCurrentlyDigitizing Then
@@ -398,7 +398,7 @@ ionWiringFunction_Error:
         End If
 
         Dim iNetError As Short
-        Dim resp_L As Integer, whichRecord As Integer
+        Dim fileNum As Integer, whichRecord As Integer
         Dim n_ATExit As Short
         Dim numDisp_forTestingIfDisplayIncreases As Integer, numExtraLines As Integer
         ' The comparison gives a Boolean, which becomes -1 (True) or 0 in this Short. The section
@@ -443,10 +443,10 @@ ionWiringFunction_Error:
 
         ' FreeFile gives a file number not in use. The file is always Internal.iNt in the folder
         ' the driver reports, and a save overwrites it.
-        resp_L = FreeFile()
+        fileNum = FreeFile()
 
         If isSave Then
-            FileOpen(resp_L, data_Filepath & "\Internal.iNt", OpenMode.Output)
+            FileOpen(fileNum, data_Filepath & "\Internal.iNt", OpenMode.Output)
         Else
             ' Each section is a run of WriteLine records read back field by field with Input.
             ' Timing lines hold name and value. Digitize and display box lines hold index, name
@@ -454,7 +454,7 @@ ionWiringFunction_Error:
             ' these field counts in this section order, so a load must use the same section flags
             ' as the save that wrote the file. A section that is in the file but skipped on load
             ' would be read by the next section's reader.
-            FileOpen(resp_L, data_Filepath & "\Internal.iNt", OpenMode.Input)
+            FileOpen(fileNum, data_Filepath & "\Internal.iNt", OpenMode.Input)
         End If
         If n_ATExit <> 0 Then
             Exit Sub
@@ -469,16 +469,16 @@ ionWiringFunction_Error:
         If (isSave And doTimingInfo) Then
             ' Store digitization technique information; the flags as numbers (True is -1), since
             ' the loader reads every value of this section as a number.
-            WriteLine(resp_L, "TimingParams_Start", 0)
-            WriteLine(resp_L, "gNumScans", gNumScans)
-            WriteLine(resp_L, "gPtsPerScan_nextDigi", gPtsPerScan_nextDigi)
-            WriteLine(resp_L, "gSampleRate_nextDigi", gSampleRate_nextDigi)
-            WriteLine(resp_L, "gContinuousScans", gContinuousScans)
-            WriteLine(resp_L, "gProcessSegmentsInsteadOfScans", CShort(gProcessSegmentsInsteadOfScans))
-            WriteLine(resp_L, "gRun_EndUser_PostAcqAnalysis", CShort(gRun_EndUser_PostAcqAnalysis))
-            WriteLine(resp_L, "gRun_EndUser_SegmentProcessor", CShort(gRun_EndUser_SegmentProcessor))
-            WriteLine(resp_L, "gCopyChannelsFromNetworkPage", CShort(gCopyChannelsFromNetworkPage))
-            WriteLine(resp_L, "TimingParams_End", 0)
+            WriteLine(fileNum, "TimingParams_Start", 0)
+            WriteLine(fileNum, "gNumScans", gNumScans)
+            WriteLine(fileNum, "gPtsPerScan_nextDigi", gPtsPerScan_nextDigi)
+            WriteLine(fileNum, "gSampleRate_nextDigi", gSampleRate_nextDigi)
+            WriteLine(fileNum, "gContinuousScans", gContinuousScans)
+            WriteLine(fileNum, "gProcessSegmentsInsteadOfScans", CShort(gProcessSegmentsInsteadOfScans))
+            WriteLine(fileNum, "gRun_EndUser_PostAcqAnalysis", CShort(gRun_EndUser_PostAcqAnalysis))
+            WriteLine(fileNum, "gRun_EndUser_SegmentProcessor", CShort(gRun_EndUser_SegmentProcessor))
+            WriteLine(fileNum, "gCopyChannelsFromNetworkPage", CShort(gCopyChannelsFromNetworkPage))
+            WriteLine(fileNum, "TimingParams_End", 0)
 
         Else
             ' If we are in the load part, then Interpret the timing lines
@@ -487,45 +487,45 @@ ionWiringFunction_Error:
                 ' unknown name only adds to numExtraLines.
                 Do
                     ' read in the field name
-                    Input(resp_L, channelName)
+                    Input(fileNum, fieldName)
                     ' read in a double precision value
-                    Input(resp_L, respNumber)
+                    Input(fileNum, respNumber)
                     '
-                    If StrComp(channelName, "TimingParams_Start") = 0 Then
+                    If StrComp(fieldName, "TimingParams_Start") = 0 Then
                         ' The start marker only needs to be consumed; its value is not used.
 
-                    ElseIf StrComp(channelName, "TimingParams_End") = 0 Then
+                    ElseIf StrComp(fieldName, "TimingParams_End") = 0 Then
                         Exit Do
 
-                    ElseIf StrComp(channelName, "gNumScans") = 0 Then
+                    ElseIf StrComp(fieldName, "gNumScans") = 0 Then
                         gNumScans = respNumber
 
-                    ElseIf StrComp(channelName, "gPtsPerScan_nextDigi") = 0 Then
+                    ElseIf StrComp(fieldName, "gPtsPerScan_nextDigi") = 0 Then
                         gPtsPerScan_nextDigi = respNumber
 
-                    ElseIf StrComp(channelName, "gSampleRate_nextDigi") = 0 Then
+                    ElseIf StrComp(fieldName, "gSampleRate_nextDigi") = 0 Then
                         gSampleRate_nextDigi = respNumber
 
-                    ElseIf StrComp(channelName, "gContinuousScans") = 0 Then
+                    ElseIf StrComp(fieldName, "gContinuousScans") = 0 Then
                         gContinuousScans = respNumber
 
-                    ElseIf StrComp(channelName, "gProcessSegmentsInsteadOfScans") = 0 Then
+                    ElseIf StrComp(fieldName, "gProcessSegmentsInsteadOfScans") = 0 Then
                         ' Stored as a flag: any nonzero value is true.
                         gProcessSegmentsInsteadOfScans = (respNumber <> 0)
 
-                    ElseIf StrComp(channelName, "gRun_EndUser_PostAcqAnalysis") = 0 Then
+                    ElseIf StrComp(fieldName, "gRun_EndUser_PostAcqAnalysis") = 0 Then
                         gRun_EndUser_PostAcqAnalysis = respNumber
 
-                    ElseIf StrComp(channelName, "gRun_EndUser_SegmentProcessor") = 0 Then
+                    ElseIf StrComp(fieldName, "gRun_EndUser_SegmentProcessor") = 0 Then
                         gRun_EndUser_SegmentProcessor = respNumber
 
-                    ElseIf StrComp(channelName, "gCopyChannelsFromNetworkPage") = 0 Then
+                    ElseIf StrComp(fieldName, "gCopyChannelsFromNetworkPage") = 0 Then
                         gCopyChannelsFromNetworkPage = (respNumber <> 0)
 
                     Else
                         numExtraLines = numExtraLines + 1
                     End If
-                Loop While Not EOF(resp_L)
+                Loop While Not EOF(fileNum)
 
                 ' The settings are applied once, after the whole section is read, so timing lines
                 ' may come in any order. gWaitTillDigitizationCompletes is not in the file and
@@ -542,44 +542,44 @@ ionWiringFunction_Error:
         '=======================================================================
         If (isSave And doDigitizeData) Then
             ' First Let's store the number of channels
-            WriteLine(resp_L, 0, "DigitizeData_Start", gNumDigiCh)
+            WriteLine(fileNum, 0, "DigitizeData_Start", gNumDigiCh)
 
             ' The channel count rides in the value field of the start line, with index 0. The
             ' loader resizes gDigiChan from it before any channel line.
             For Dchan = 0 To gNumDigiCh - 1
                 '   Store {netNum_, deviceNum_, moduleNum_, chanNum_ } info now
-                WriteLine(resp_L, Dchan, "netNum", gDigiChan(Dchan).netNum)
-                WriteLine(resp_L, Dchan, "deviceNum", gDigiChan(Dchan).deviceNum)
-                WriteLine(resp_L, Dchan, "moduleNum", gDigiChan(Dchan).moduleNum)
-                WriteLine(resp_L, Dchan, "chanNum", gDigiChan(Dchan).chanNum)
+                WriteLine(fileNum, Dchan, "netNum", gDigiChan(Dchan).netNum)
+                WriteLine(fileNum, Dchan, "deviceNum", gDigiChan(Dchan).deviceNum)
+                WriteLine(fileNum, Dchan, "moduleNum", gDigiChan(Dchan).moduleNum)
+                WriteLine(fileNum, Dchan, "chanNum", gDigiChan(Dchan).chanNum)
 
                 ' store the fields
-                WriteLine(resp_L, Dchan, "bNum", gDigiChan(Dchan).bNum)
-                WriteLine(resp_L, Dchan, "dNum", gDigiChan(Dchan).dNum)
-                WriteLine(resp_L, Dchan, "numValidPts", gDigiChan(Dchan).dataArrayY.numValidPts)
-                WriteLine(resp_L, Dchan, "numBufferPts", gDigiChan(Dchan).dataArrayY.numBufferPts)
-                WriteLine(resp_L, Dchan, "ptsPerXunit", gDigiChan(Dchan).dataArrayY.ptsPerXunit)
-                WriteLine(resp_L, Dchan, "firstPt_Xunits", gDigiChan(Dchan).dataArrayY.firstPt_Xunits)
-                WriteLine(resp_L, Dchan, "massageType", gDigiChan(Dchan).massageType)
-                WriteLine(resp_L, Dchan, "runD", gDigiChan(Dchan).runEndUser_SegmentProcessor)
+                WriteLine(fileNum, Dchan, "bNum", gDigiChan(Dchan).bNum)
+                WriteLine(fileNum, Dchan, "dNum", gDigiChan(Dchan).dNum)
+                WriteLine(fileNum, Dchan, "numValidPts", gDigiChan(Dchan).dataArrayY.numValidPts)
+                WriteLine(fileNum, Dchan, "numBufferPts", gDigiChan(Dchan).dataArrayY.numBufferPts)
+                WriteLine(fileNum, Dchan, "ptsPerXunit", gDigiChan(Dchan).dataArrayY.ptsPerXunit)
+                WriteLine(fileNum, Dchan, "firstPt_Xunits", gDigiChan(Dchan).dataArrayY.firstPt_Xunits)
+                WriteLine(fileNum, Dchan, "massageType", gDigiChan(Dchan).massageType)
+                WriteLine(fileNum, Dchan, "runD", gDigiChan(Dchan).runEndUser_SegmentProcessor)
             Next Dchan
             If n_ATExit <> 0 Then
                 Exit Sub
             End If
-            WriteLine(resp_L, 0, "DigitizeData_End", 0)
+            WriteLine(fileNum, 0, "DigitizeData_End", 0)
 
         Else
             ' If we are in the load part, then Interpret the data next
             If doDigitizeData Then
                 Do
                     ' read in the Channel Number
-                    Input(resp_L, Dchan)
+                    Input(fileNum, Dchan)
                     ' read in the field name
-                    Input(resp_L, channelName)
+                    Input(fileNum, fieldName)
                     ' read in a double precision value
-                    Input(resp_L, respNumber)
+                    Input(fileNum, respNumber)
                     ' resize the channel array to the number of channels in the file
-                    If StrComp(channelName, "DigitizeData_Start") = 0 Then
+                    If StrComp(fieldName, "DigitizeData_Start") = 0 Then
                         gNumDigiCh = respNumber
                         ' ReDim sets the upper bound, so a count of 3 gives elements 0 to 3, one
                         ' more than used. Preserve keeps the existing entries, so a channel field
@@ -591,49 +591,49 @@ ionWiringFunction_Error:
                         ' The end marker is honored in both branches, so it stops the loop
                         ' whatever index it carries. Lines read before the start marker are
                         ' checked against the previous gNumDigiCh.
-                        If StrComp(channelName, "DigitizeData_End") = 0 Then
+                        If StrComp(fieldName, "DigitizeData_End") = 0 Then
                             Exit Do
                         End If
                         ' With a count of zero, the start line itself lands here and is counted.
                         numExtraLines = numExtraLines + 1
                     Else
-                        If StrComp(channelName, "DigitizeData_End") = 0 Then
+                        If StrComp(fieldName, "DigitizeData_End") = 0 Then
                             Exit Do
-                        ElseIf StrComp(channelName, "DigitizeData_Start") = 0 Then
+                        ElseIf StrComp(fieldName, "DigitizeData_Start") = 0 Then
                             ' The start marker carries nothing more to store.
-                        ElseIf StrComp(channelName, "netNum") = 0 Then
+                        ElseIf StrComp(fieldName, "netNum") = 0 Then
                             gDigiChan(Dchan).netNum = respNumber
-                        ElseIf StrComp(channelName, "deviceNum") = 0 Then
+                        ElseIf StrComp(fieldName, "deviceNum") = 0 Then
                             gDigiChan(Dchan).deviceNum = respNumber
-                        ElseIf StrComp(channelName, "moduleNum") = 0 Then
+                        ElseIf StrComp(fieldName, "moduleNum") = 0 Then
                             gDigiChan(Dchan).moduleNum = respNumber
-                        ElseIf StrComp(channelName, "chanNum") = 0 Then
+                        ElseIf StrComp(fieldName, "chanNum") = 0 Then
                             gDigiChan(Dchan).chanNum = respNumber
 
-                        ElseIf StrComp(channelName, "bNum") = 0 Then
+                        ElseIf StrComp(fieldName, "bNum") = 0 Then
                             ' CShort rounds half to even, so 2.5 becomes 2. A value outside -32768
                             ' to 32767 raises an error that goes to the handler.
                             gDigiChan(Dchan).bNum = CShort(respNumber)
-                        ElseIf StrComp(channelName, "dNum") = 0 Then
+                        ElseIf StrComp(fieldName, "dNum") = 0 Then
                             gDigiChan(Dchan).dNum = CShort(respNumber)
-                        ElseIf StrComp(channelName, "numValidPts") = 0 Then
+                        ElseIf StrComp(fieldName, "numValidPts") = 0 Then
                             gDigiChan(Dchan).dataArrayY.numValidPts = respNumber
-                        ElseIf StrComp(channelName, "numBufferPts") = 0 Then
+                        ElseIf StrComp(fieldName, "numBufferPts") = 0 Then
                             gDigiChan(Dchan).dataArrayY.numBufferPts = respNumber
-                        ElseIf StrComp(channelName, "ptsPerXunit") = 0 Then
+                        ElseIf StrComp(fieldName, "ptsPerXunit") = 0 Then
                             gDigiChan(Dchan).dataArrayY.ptsPerXunit = respNumber
-                        ElseIf StrComp(channelName, "firstPt_Xunits") = 0 Then
+                        ElseIf StrComp(fieldName, "firstPt_Xunits") = 0 Then
                             gDigiChan(Dchan).dataArrayY.firstPt_Xunits = respNumber
-                        ElseIf StrComp(channelName, "massageType") = 0 Then
+                        ElseIf StrComp(fieldName, "massageType") = 0 Then
                             gDigiChan(Dchan).massageType = respNumber
-                        ElseIf StrComp(channelName, "runD") = 0 Then
+                        ElseIf StrComp(fieldName, "runD") = 0 Then
                             gDigiChan(Dchan).runEndUser_SegmentProcessor = respNumber
                         Else
                             ' increment the number of extra Lines that we found
                             numExtraLines = numExtraLines + 1
                         End If
                     End If
-                Loop While Not EOF(resp_L)
+                Loop While Not EOF(fileNum)
                 ' load the channel addresses of the loaded channels
                 For Dchan = 0 To gNumDigiCh - 1
                     ' chAddrDLL is not stored in the file. It is rebuilt for each channel from the
@@ -660,19 +660,19 @@ ionWiringFunction_Error:
         If (isSave And doDisplayBoxInfo) Then
             ' The box count is written, but the loader does not resize gBox from it. Lines for
             ' boxes at or past the current gNumBoxes are counted as unrecognized.
-            WriteLine(resp_L, 0, "DisplayBox_Start", gNumBoxes)
+            WriteLine(fileNum, 0, "DisplayBox_Start", gNumBoxes)
             For boxIndex = 0 To gNumBoxes - 1
-                WriteLine(resp_L, boxIndex, "numDisp", gBox(boxIndex).numDisp)
-                WriteLine(resp_L, boxIndex, "hPos_scroll_lastValue", gBox(boxIndex).hPos_scroll_lastValue)
-                WriteLine(resp_L, boxIndex, "vPos_scroll_lastValue", gBox(boxIndex).vPos_scroll_lastValue)
+                WriteLine(fileNum, boxIndex, "numDisp", gBox(boxIndex).numDisp)
+                WriteLine(fileNum, boxIndex, "hPos_scroll_lastValue", gBox(boxIndex).hPos_scroll_lastValue)
+                WriteLine(fileNum, boxIndex, "vPos_scroll_lastValue", gBox(boxIndex).vPos_scroll_lastValue)
                 ' added to fix a problem with loading a save file with a different
                 '  default autoAddPolicy
-                WriteLine(resp_L, boxIndex, "autoAddPolicy", gBox(boxIndex).autoAddPolicy)
+                WriteLine(fileNum, boxIndex, "autoAddPolicy", gBox(boxIndex).autoAddPolicy)
                 If n_ATExit <> 0 Then
                     Exit Sub
                 End If
             Next boxIndex
-            WriteLine(resp_L, 0, "DisplayBox_End", 0)
+            WriteLine(fileNum, 0, "DisplayBox_End", 0)
 
         Else
             ' If we are in the load part, then Interpret the data next
@@ -680,46 +680,46 @@ ionWiringFunction_Error:
             If doDisplayBoxInfo Then
                 Do
                     ' read in the Box Number
-                    Input(resp_L, boxIndex)
+                    Input(fileNum, boxIndex)
                     ' read in the field name
-                    Input(resp_L, channelName)
+                    Input(fileNum, fieldName)
                     ' read in a double precision value
-                    Input(resp_L, respNumber)
+                    Input(fileNum, respNumber)
                     ' if this box is out of range, then handle that special error
                     If boxIndex < 0 Or boxIndex >= gNumBoxes Then
                         ' The end marker is honored even with an out-of-range box, and the start
                         ' marker is never counted as unrecognized.
-                        If StrComp(channelName, "DisplayBox_End") = 0 Then
+                        If StrComp(fieldName, "DisplayBox_End") = 0 Then
                             Exit Do
-                        ElseIf StrComp(channelName, "DisplayBox_Start") <> 0 Then
+                        ElseIf StrComp(fieldName, "DisplayBox_Start") <> 0 Then
                             numExtraLines = numExtraLines + 1
                         End If
                     Else
-                        If StrComp(channelName, "DisplayBox_Start") = 0 Then
+                        If StrComp(fieldName, "DisplayBox_Start") = 0 Then
                             whichRecord = respNumber
 
-                        ElseIf StrComp(channelName, "DisplayBox_End") = 0 Then
+                        ElseIf StrComp(fieldName, "DisplayBox_End") = 0 Then
                             Exit Do
 
-                        ElseIf StrComp(channelName, "numDisp") = 0 Then
+                        ElseIf StrComp(fieldName, "numDisp") = 0 Then
                             ' numDisp is read but not applied to gBox. Displays are added in the
                             ' display info section as higher indexes appear.
                             numDisp_forTestingIfDisplayIncreases = respNumber
 
-                        ElseIf StrComp(channelName, "hPos_scroll_lastValue") = 0 Then
+                        ElseIf StrComp(fieldName, "hPos_scroll_lastValue") = 0 Then
                             gBox(boxIndex).hPos_scroll_lastValue = respNumber
 
-                        ElseIf StrComp(channelName, "vPos_scroll_lastValue") = 0 Then
+                        ElseIf StrComp(fieldName, "vPos_scroll_lastValue") = 0 Then
                             gBox(boxIndex).vPos_scroll_lastValue = respNumber
 
-                        ElseIf StrComp(channelName, "autoAddPolicy") = 0 Then
+                        ElseIf StrComp(fieldName, "autoAddPolicy") = 0 Then
                             gBox(boxIndex).autoAddPolicy = respNumber
                         Else
                             ' This is a non-recognized case!
                             numExtraLines = numExtraLines + 1
                         End If
                     End If
-                Loop While Not EOF(resp_L)
+                Loop While Not EOF(fileNum)
             End If
         End If
 
@@ -731,23 +731,23 @@ ionWiringFunction_Error:
         '=======================================================================
         If (isSave And doDisplayInfo) Then
             ' cycle through all of the display boxes
-            WriteLine(resp_L, 0, 0, "DisplayInfo_Start", 0)
+            WriteLine(fileNum, 0, 0, "DisplayInfo_Start", 0)
             ' Start and end lines carry box 0 and display 0 so that every line has four fields.
             For boxIndex = 0 To gNumBoxes - 1
                 For i = 0 To gBox(boxIndex).numDisp - 1
-                    WriteLine(resp_L, boxIndex, i, "left", gBox(boxIndex).disp(i).dispLeft_xEU)
-                    WriteLine(resp_L, boxIndex, i, "right", gBox(boxIndex).disp(i).dispRight_xEU)
-                    WriteLine(resp_L, boxIndex, i, "top", gBox(boxIndex).disp(i).dispTop_yEu)
-                    WriteLine(resp_L, boxIndex, i, "bot", gBox(boxIndex).disp(i).dispBot_yEu)
-                    WriteLine(resp_L, boxIndex, i, "showGrid", gBox(boxIndex).disp(i).showGrid)
-                    WriteLine(resp_L, boxIndex, i, "cNum", gBox(boxIndex).disp(i).cNum)
-                    WriteLine(resp_L, boxIndex, i, "displayType", gBox(boxIndex).disp(i).displayType)
+                    WriteLine(fileNum, boxIndex, i, "left", gBox(boxIndex).disp(i).dispLeft_xEU)
+                    WriteLine(fileNum, boxIndex, i, "right", gBox(boxIndex).disp(i).dispRight_xEU)
+                    WriteLine(fileNum, boxIndex, i, "top", gBox(boxIndex).disp(i).dispTop_yEu)
+                    WriteLine(fileNum, boxIndex, i, "bot", gBox(boxIndex).disp(i).dispBot_yEu)
+                    WriteLine(fileNum, boxIndex, i, "showGrid", gBox(boxIndex).disp(i).showGrid)
+                    WriteLine(fileNum, boxIndex, i, "cNum", gBox(boxIndex).disp(i).cNum)
+                    WriteLine(fileNum, boxIndex, i, "displayType", gBox(boxIndex).disp(i).displayType)
                 Next i
                 If n_ATExit <> 0 Then
                     Exit Sub
                 End If
             Next boxIndex
-            WriteLine(resp_L, 0, 0, "DisplayInfo_End", 0)
+            WriteLine(fileNum, 0, 0, "DisplayInfo_End", 0)
 
         Else
             ' If we are in the load part, then Interpret the data next
@@ -755,19 +755,19 @@ ionWiringFunction_Error:
             If doDisplayInfo Then
                 Do
                     ' read in the Box Number and the display index
-                    Input(resp_L, boxIndex)
-                    Input(resp_L, i)
+                    Input(fileNum, boxIndex)
+                    Input(fileNum, i)
                     ' read in the field name
-                    Input(resp_L, channelName)
+                    Input(fileNum, fieldName)
                     ' read in a double precision value
-                    Input(resp_L, respNumber)
+                    Input(fileNum, respNumber)
                     ' if this display is out of range, then handle that special error
                     If boxIndex < 0 Or boxIndex >= gNumBoxes Or i < 0 Then
                         ' A display index past numDisp is not out of range here; it is handled
                         ' below by adding displays.
-                        If StrComp(channelName, "DisplayInfo_End") = 0 Then
+                        If StrComp(fieldName, "DisplayInfo_End") = 0 Then
                             Exit Do
-                        ElseIf StrComp(channelName, "DisplayInfo_Start") <> 0 Then
+                        ElseIf StrComp(fieldName, "DisplayInfo_Start") <> 0 Then
                             numExtraLines = numExtraLines + 1
                         End If
                     Else
@@ -787,37 +787,37 @@ ionWiringFunction_Error:
                         End If
 
 
-                        If StrComp(channelName, "DisplayInfo_Start") = 0 Then
+                        If StrComp(fieldName, "DisplayInfo_Start") = 0 Then
                             ' The start marker carries nothing more to store.
-                        ElseIf StrComp(channelName, "DisplayInfo_End") = 0 Then
+                        ElseIf StrComp(fieldName, "DisplayInfo_End") = 0 Then
                             Exit Do
-                        ElseIf StrComp(channelName, "left") = 0 Then
+                        ElseIf StrComp(fieldName, "left") = 0 Then
                             gBox(boxIndex).disp(i).dispLeft_xEU = respNumber
-                        ElseIf StrComp(channelName, "right") = 0 Then
+                        ElseIf StrComp(fieldName, "right") = 0 Then
                             gBox(boxIndex).disp(i).dispRight_xEU = respNumber
-                        ElseIf StrComp(channelName, "top") = 0 Then
+                        ElseIf StrComp(fieldName, "top") = 0 Then
                             gBox(boxIndex).disp(i).dispTop_yEu = respNumber
-                        ElseIf StrComp(channelName, "bot") = 0 Then
+                        ElseIf StrComp(fieldName, "bot") = 0 Then
                             gBox(boxIndex).disp(i).dispBot_yEu = respNumber
-                        ElseIf StrComp(channelName, "showGrid") = 0 Then
+                        ElseIf StrComp(fieldName, "showGrid") = 0 Then
                             gBox(boxIndex).disp(i).showGrid = respNumber
 
-                        ElseIf StrComp(channelName, "cNum") = 0 Then
+                        ElseIf StrComp(fieldName, "cNum") = 0 Then
                             gBox(boxIndex).disp(i).cNum = respNumber
-                        ElseIf StrComp(channelName, "displayType") = 0 Then
+                        ElseIf StrComp(fieldName, "displayType") = 0 Then
                             gBox(boxIndex).disp(i).displayType = respNumber
                         Else
                             ' This is a non-recognized case!
                             numExtraLines = numExtraLines + 1
                         End If
                     End If
-                Loop While Not EOF(resp_L)
+                Loop While Not EOF(fileNum)
             End If
 
         End If
 
         ' The file is closed before the end user data step.
-        FileClose(resp_L)
+        FileClose(fileNum)
         If n_ATExit <> 0 Then
             Exit Sub
         End If
@@ -847,7 +847,7 @@ ionWiringFunction_Error:
         Exit Sub
 
 CatchFileOpenSaveErrors_here:
-        FileClose(resp_L)
+        FileClose(fileNum)
         If n_ATExit = 0 Then
             MsgBox(Err.Description)
         Else
