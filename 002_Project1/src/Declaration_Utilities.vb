@@ -844,11 +844,11 @@ Module Declaration_Utilities
     Structure chAddr
         Public chAddrDLL As chAddrP
         Public netNum As Byte '------------ net id number  for the network attached to this module
-        Public deviceNum As Byte '------------ module id number
-        Public moduleNum As Byte '------------ module type number
+        Public deviceNum As Byte '------------ device number
+        Public moduleNum As Byte '------------ module number
         Public chanNum As Byte '------------ channel number
-        Public bNum As Short '------------ which buffer (of 3) is this channel bNType hooked to at present
-        Public dNum As Short '------------ which field tells about the number of collected points
+        Public bNum As Short '------------ display box this channel is drawn in, -1 for none
+        Public dNum As Short '------------ display within that box, -1 for none
         ''' <summary>
         ''' This is embedded by value, so changes made through a copy of chAddr do not reach the
         ''' original's counts or pin state.
