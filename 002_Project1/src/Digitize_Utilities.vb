@@ -679,7 +679,7 @@ cleanExit:
 
     '=========================================================================
     'Starts a digitization that the timer services: attach the arrays, set the timing, press
-    'button 1, then DigitizeProcess_Tick calls DigitizeProcess_ServiceIncomingData on every tick.
+    'the start button, then DigitizeProcess_Tick calls DigitizeProcess_ServiceIncomingData on every tick.
     Public Function DigitizeProcess_Start() As Short
         Dim returnVar As Short
         Dim cNum As Short
